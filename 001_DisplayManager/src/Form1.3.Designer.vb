@@ -1,0 +1,52 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label3 As Label
+    Friend WithEvents MCDCBTN As Button
+    Friend WithEvents SecondaryLaps As Label
+    Friend WithEvents PingToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Output As GroupBox
+    Friend WithEvents ClearDefaultsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents AllDullBTN As Button
+    Friend WithEvents AllBrightBTN As Button
+    Friend WithEvents PingBTN As Button
+    Friend WithEvents UnBlankBTN As Button
+    Friend WithEvents PingProgressBar As ToolStripProgressBar
+    Friend WithEvents YellowFlagBTN As Button
+    Friend WithEvents GreenFlagBTN As Button
+    Friend WithEvents RedFlagBTN As Button
+    Friend WithEvents NoFlagBTN As Button
+    Friend WithEvents MCFlag As Label
+    Friend WithEvents TickCounterTimer As Timer
+    Friend WithEvents PrimaryAutoTT As CheckBox
+    Friend WithEvents PrimaryQualCheck As CheckBox
+    Friend WithEvents SecondaryAutoTT As CheckBox
+    Friend WithEvents SecondaryQualCheck As CheckBox
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents VersionLabel As ToolStripStatusLabel
+    Friend WithEvents ForceBroadcastToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ClearBroadcastAddressToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents PrimaryTrackLength As Label
+    Friend WithEvents SecondaryTrackLength As Label
+    Friend WithEvents SendTestMessageToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolsDropDown As ToolStripDropDownButton
+    Friend WithEvents ClubTranspondersToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents EventBuilderToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripDropDownButton1 As ToolStripDropDownButton
+    Friend WithEvents RegisterNowToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents InfomationToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripDropDownButton2 As ToolStripDropDownButton
+    Friend WithEvents ViewHelpToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents RequestFeatureToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents RegistrationKeyRequestToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ReportAnIssueToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents PrimaryClass As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents SecondaryClass As Label
+    Friend WithEvents Label11 As Label
+    Friend WithEvents TrackRecordsToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents TrackRecordsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents DisableNewRecordsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents EnableAutoUpdateToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents NotifyIcon1 As NotifyIcon
+End Class

@@ -1,0 +1,3 @@
+Public Class CustomPlug
+
+End Class

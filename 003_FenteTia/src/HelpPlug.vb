@@ -1,0 +1,18 @@
+Public Module HelpPlug
+
+    Public Sub AccessHelp(helpSite As String)
+        Dim x As MsgBoxResult = MsgBox("Open Help?", MsgBoxStyle.YesNo, "Help")
+        If x = vbYes Then
+            Process.Start(helpSite)
+        End If
+    End Sub
+
+
+    Public Sub RequestFeature(featRequest As String)
+        Dim x As MsgBoxResult = MsgBox("Request Feature?", MsgBoxStyle.YesNo, "Improve")
+        If x = vbYes Then
+            Process.Start(featRequest)
+        End If
+    End Sub
+
+End Module
