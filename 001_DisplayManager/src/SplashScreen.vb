@@ -121,7 +121,7 @@ Public Class SplashScreen
             RegistrationForm.Show()
             Me.Close()
         Else
-            Dim StartForm As New Form1
+            Dim StartForm As Form1 = Form1
             StartForm.Registration = Registration
             ' LastBoot is only advanced on the path to the main window. The registration path
             ' keeps the old value.

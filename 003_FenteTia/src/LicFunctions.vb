@@ -35,6 +35,7 @@ Module LicFunctions
             Exit Function
         End If
 
+        Try
         Dim Qry As New WqlObjectQuery("select * from Win32_LogicalDisk where MediaType = 12")
         Dim Searcher As New ManagementObjectSearcher(Qry)
         For Each MO As ManagementObject In Searcher.Get()
@@ -52,6 +53,10 @@ Module LicFunctions
             End If
 
         Next
+
+        Catch ex As Exception
+            ' No WMI on this system (as under mono): the default below stands.
+        End Try
 
         GenHDID = "221409C8366"
 
