@@ -277,6 +277,30 @@ Namespace My
                 Me("ServerRecordsPassword") = value
             End Set
         End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("")>
+        Public Property ServerAddress() As String
+            Get
+                Return CType(Me("ServerAddress"), String)
+            End Get
+            Set
+                Me("ServerAddress") = value
+            End Set
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("8000")>
+        Public Property ServerPort() As Integer
+            Get
+                Return CType(Me("ServerPort"), Integer)
+            End Get
+            Set
+                Me("ServerPort") = value
+            End Set
+        End Property
     End Class
 End Namespace
 
