@@ -10,6 +10,7 @@ cd bin/Debug/net48
 rm -f results.xml
 export MONO_IOMAP=all
 unshare -n bash -c 'ip link set lo up && exec xvfb-run -a mono "$0" Tests.dll -noappdomain -parallel none -xml results.xml "$@"' "$runner" "$@" || status=$?
+[ -s results.xml ] || { echo "the test run ended without results"; exit 1; }
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
 a = ET.parse('results.xml').getroot().find('assembly')
