@@ -634,7 +634,9 @@ Partial Public Class X2Connection
     Private Sub NotifyMessageReceived(ByVal notificationType As MDP_NOTIFY_TYPE, ByVal messages As List(Of CANMessage))
         If notificationType <> MDP_NOTIFY_TYPE.CDP_SIM Then
             For Each _Action In X2NotifyMessageReceived
-                CType(CObj(_Action), Action(Of List(Of CANMessage))).Invoke(messages)
+                For Each M As CANMessage In messages
+                    _Action.Invoke(M)
+                Next
             Next
         End If
     End Sub
