@@ -49,6 +49,7 @@ Public Class Updater
             Dim _IniFile As New INI(StartupPath + "\update.ini")
             _appdirectory = _IniFile.GetString("Updates", "AppDir", "")
             _ProcessToKill = _IniFile.GetString("Updates", "Process", "")
+            _baseWebAddress = _IniFile.GetString("Updates", "BaseWebAddress", _baseWebAddress)
             _CurrentVersion = System.Version.Parse(FileVersionInfo.GetVersionInfo(_appdirectory & "\" & _ProcessToKill & ".exe").FileVersion).ToString
             validfolder = True
         Else
@@ -69,7 +70,7 @@ Public Class Updater
             If My.Computer.FileSystem.FileExists(_settingsdirectory & "\update.ini") Then
                 Dim _IniFile2 As New INI(_settingsdirectory & "\update.ini")
 
-                Dim _NotificationsString As String = _IniFile2.GetString("Settings", "Notifications", "")
+                Dim _NotificationsString As String = _IniFile2.GetString("Settings", "Notifications", Nothing)
                 If _NotificationsString IsNot Nothing Then
                     If _NotificationsString = "False" Then
                         NotificationsCB.Checked = False
@@ -78,7 +79,7 @@ Public Class Updater
                     End If
                 End If
 
-                Dim _UseBetaString As String = _IniFile2.GetString("Settings", "UseBeta", "")
+                Dim _UseBetaString As String = _IniFile2.GetString("Settings", "UseBeta", Nothing)
                 If _UseBetaString IsNot Nothing Then
                     If _UseBetaString = "False" Then
                         UseBetaCB.Checked = False
@@ -384,6 +385,13 @@ Public Class Updater
         Try
             For Each p As Process In Diagnostics.Process.GetProcessesByName(ProcessToKill)
                 p.Kill()
+            Next
+            ' Under mono a program's process is named after mono; its command line names the program.
+            For Each p As Process In Diagnostics.Process.GetProcesses()
+                Try
+                    If p.ProcessName.StartsWith("mono") AndAlso File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(Chr(0)).Any(Function(a) Path.GetFileName(a.Replace("\", "/")) = ProcessToKill & ".exe") Then p.Kill()
+                Catch ex As Exception
+                End Try
             Next
         Catch ex As Exception
         End Try
