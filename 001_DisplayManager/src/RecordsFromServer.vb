@@ -579,9 +579,7 @@ Public Class RecordsFromServer
 
     Private Sub ClearDisplays(ByVal objToClear As Object)
         If objToClear IsNot Nothing Then
-            For Each RL As ListViewItem In objToClear.Items
-                RL.Remove()
-            Next
+            objToClear.Items.Clear()
             objToClear.Refresh()
         End If
     End Sub
@@ -739,6 +737,11 @@ Public Class RecordsFromServer
                     If Not Found Then
                         OldTime.Add(NL)
                     End If
+                Next
+                ' Local times that the download has no class and laps for are kept too.
+                For Each NLI In TempList
+                    Dim firstline = NLI.Split(",")
+                    If Not V_Times(V_TrackList.IndexOf(RL)).Any(Function(NL) NL.Split(",")(0) = firstline(0) And NL.Split(",")(3) = firstline(3)) Then OldTime.Add(NLI)
                 Next
                 Using w As New System.IO.StreamWriter(Filelocation & RL & ".txt")
                     For Each NL As String In OldTime

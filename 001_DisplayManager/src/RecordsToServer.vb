@@ -569,9 +569,7 @@ Public Class RecordsToServer
     End Sub
     Private Sub ClearDisplays(objToClear As Object)
         If objToClear IsNot Nothing Then
-            For Each ob As ListViewItem In objToClear.Items
-                ob.Remove()
-            Next
+            objToClear.Items.Clear()
             objToClear.Refresh()
         End If
     End Sub

@@ -228,9 +228,7 @@ Public Class TrackRecords
     ''' </summary>
     Private Sub ClearDisplays(ByVal objToClear As Object)
         If objToClear IsNot Nothing Then
-            For Each item As ListViewItem In objToClear.Items
-                item.Remove()
-            Next
+            objToClear.Items.Clear()
             objToClear.Refresh()
         End If
     End Sub
@@ -635,7 +633,6 @@ Public Class TrackRecords
                             ' write one line for each record
                             Sw.WriteLine(Track + "," + DataLine(0) + "," + DataLine(1) + "," + DataLine(2) + "," & DataLine(3) + "," + DataLine(4) + ",")
                         Next
-                        filelist.Add(File.Name)
                         Console.WriteLine(File.Name)
                     Next
                 End Using
