@@ -293,6 +293,11 @@ Public Class RecordsTests
             Assert.Equal(2, Editor.TrackList.Items.Count)
             Assert.Equal("alice", Encryption.Decrypt(MySettings.Default.ServerRecordsUsername, ""))
             Assert.Equal("secret", Encryption.Decrypt(MySettings.Default.ServerRecordsPassword, ""))
+            ' Again with the remembered login, and Replace All.
+            Answering(AddressOf Editor.FromServerToolStripMenuItem1.PerformClick,
+                      Dialog(Of RecordsFromServer)(Sub(d) d.ConnectBTN.PerformClick(), Function(d) d.UsernameTB.Text = "alice" And d.PasswordTB.Text = "secret"),
+                      Dialog(Of RecordsFromServer)(Sub(d) d.ReplaceAllBTN.PerformClick(), Function(d) d.ReplaceAllBTN.Enabled), Yes)
+            Assert.Equal({"0,00:01:01.000,05-05-2021,GT,server gt", "0,00:00:59.000,03-03-2019,F1,server f1", "10,00:20:00.000,01-01-2018,GT,server total"}, Lines("Brands.3.9.txt"))
         End Using
     End Sub
 
