@@ -53,8 +53,7 @@ Public Class EventBuilder
 
 
     Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
-
-
+        Close()
     End Sub
 
     Private Sub RunList_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles RunList.AfterSelect

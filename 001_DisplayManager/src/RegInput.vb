@@ -39,7 +39,7 @@ Public Class RegInput
         End If
         Dim Ver() As String = My.Settings.MinimumVer.Split(".")
         If My.Application.IsNetworkDeployed Then
-            Ver = My.Application.Deployment.CurrentVersion.ToString().Split(".")
+            Ver = My.Application.Info.Version.ToString().Split(".")
         End If
         VersionNumberTB.Text = Ver(0) & "." & Ver(1)
         If Not KeyCode = "Invalid" Then

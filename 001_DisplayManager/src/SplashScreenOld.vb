@@ -24,7 +24,7 @@ Partial Public NotInheritable Class SplashScreenOld
         End If
 
         If My.Application.IsNetworkDeployed Then
-            Version.Text = "Version: " + My.Application.Deployment.CurrentVersion.ToString
+            Version.Text = "Version: " + My.Application.Info.Version.ToString
         End If
 
         ' RegToL and SerialL append to their designer text, so this must run only once per form
