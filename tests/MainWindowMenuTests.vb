@@ -21,7 +21,7 @@ Public Class MainWindowMenuTests
             AddHandler Answerer.Tick,
                 Sub()
                     Ticks += 1
-                    Dim Open As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso Match(f))
+                    Dim Open As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso Not f.IsDisposed AndAlso Match(f))
                     If Ticks > 100 Then
                         Answerer.Stop()
                         Found = Nothing
