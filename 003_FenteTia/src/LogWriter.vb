@@ -95,11 +95,14 @@ Public Class LogWriter
     End Function
 
     Public Sub PrintLog()
-
+        Console.WriteLine(GetLog())
     End Sub
 
+    ''' <summary> The text of Log.txt, or Nothing when entries go to the event log or no file exists yet. </summary>
     Public Function GetLog() As String
-
+        If _logfile AndAlso File.Exists(_registration._FileLocation + "\Log.txt") Then
+            Return File.ReadAllText(_registration._FileLocation + "\Log.txt")
+        End If
         Return Nothing
     End Function
     Public Sub UpdateLogWriter(ByVal strIn As String, ByVal pos As Integer)
