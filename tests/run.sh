@@ -1,6 +1,7 @@
 #!/bin/bash
 # Builds the three parts and the tests, then runs the tests with mono under xvfb, in a network
-# namespace of their own (loopback only), so that no packet reaches this machine's network.
+# namespace of their own (loopback only), so that no packet reaches this machine's network, with
+# the stand-ins' host names in a hosts file of their own (stubs/hosts.sh).
 set -e
 cd "$(dirname "$0")"
 dotnet build Tests.vbproj -nologo -v q -clp:ErrorsOnly
@@ -9,7 +10,7 @@ runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 cd bin/Debug/net48
 rm -f results.xml
 export MONO_IOMAP=all
-unshare -n bash -c 'ip link set lo up && exec xvfb-run -a mono "$0" Tests.dll -noappdomain -parallel none -xml results.xml "$@"' "$runner" "$@" || status=$?
+bash ../../../../stubs/hosts.sh xvfb-run -a mono "$runner" Tests.dll -noappdomain -parallel none -xml results.xml "$@" || status=$?
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
 a = ET.parse('results.xml').getroot().find('assembly')

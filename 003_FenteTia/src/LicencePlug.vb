@@ -37,7 +37,8 @@ Public Class LicencePlug
 
     Public Function ConvertToUser(inStr As String) As Boolean
         If inStr(0) = "!" Then
-            Dim D() As String = inStr.Split(",")
+            ' The user's fields run from after the "!" to the first "@".
+            Dim D() As String = inStr.Substring(1).Split("@")(0).Split(",")
             Dim E() = inStr.Split("@")
             Try
                 User.Firstname = D(0)
@@ -67,6 +68,8 @@ Public Class LicencePlug
                         Else
                             Dim software As New Software
                             software.SoftwareName = a(0)
+                            software.LicenceCount = a(1)
+                            software.Features = a(2)
                             Dim license As New SoftwareLicence
                             license.Userame = a(3)
                             license.PCKey = a(4)
