@@ -18,10 +18,10 @@ Public Class SmsPlugTests
             Assert.True(sms.ConnectButton())
             Expect(updates, "Disconnected|", "Connected|", "|5")
             sms.SendMessage("0400111222", "Race starts at 10")
-            Expect(updates, "|4")
-            Assert.Equal("alice" & vbTab & "0400111222" & vbTab & "Race starts at 10" & vbLf, File.ReadAllText(outbox))
+            ' Both answers may arrive in one read; each is reported.
             sms.RequestBalance()
-            Expect(updates, "|4")
+            Expect(updates, "|4", "|4")
+            Assert.Equal("alice" & vbTab & "0400111222" & vbTab & "Race starts at 10" & vbLf, File.ReadAllText(outbox))
             sms.Close()
             Expect(updates, "Disconnected|")
 

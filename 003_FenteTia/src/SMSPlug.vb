@@ -184,7 +184,6 @@ Public Class SMSPlug
                                     Console.WriteLine("User Data:")
                                     Console.WriteLine(RetMessage)
                                     StatusUpdate.Invoke("", RetMessage)
-                                    Return RetMessage
                                 End If
                             End If
                         Next
