@@ -23,6 +23,8 @@ Public Class RecordsTests
         For Each Made In {Folder, ServerFolder}
             If Directory.Exists(Made) Then Directory.Delete(Made, True)
         Next
+        ' The main window pointed at this test's folder goes with it.
+        MyProject.Forms.Form1 = Nothing
     End Sub
 
     ''' <summary>

@@ -22,15 +22,17 @@ Public Class StartTests
                 File.Delete(Path.Combine(licenceFolder, f))
             Next
         End If
+        ' Registration windows of this test process may be listed already: count the program's own.
+        Dim before As Integer = Split(WindowTitles(), "DisplayManager Registration").Length
         Dim start As New ProcessStartInfo("mono", "DisplayManager.exe") With {.WorkingDirectory = ProgramFolder(), .UseShellExecute = False}
         start.EnvironmentVariables("MONO_IOMAP") = "all"
         Using program As Process = Process.Start(start)
             Try
                 Dim deadline As Date = Date.Now.AddSeconds(30)
-                While Not WindowTitles().Contains("DisplayManager Registration") AndAlso Date.Now < deadline
+                While Split(WindowTitles(), "DisplayManager Registration").Length = before AndAlso Date.Now < deadline
                     Threading.Thread.Sleep(250)
                 End While
-                Assert.Contains("DisplayManager Registration", WindowTitles())
+                Assert.Equal(before + 1, Split(WindowTitles(), "DisplayManager Registration").Length)
                 ' The splash has closed itself and the program goes on with the Registration window.
                 Assert.DoesNotContain("""SplashScreen""", WindowTitles())
                 Assert.False(program.HasExited)
