@@ -1,6 +1,7 @@
 #!/bin/bash
 # Builds the three parts and the tests, then runs the tests with mono under xvfb, in a network
-# namespace of their own (loopback only), so that no packet reaches this machine's network.
+# namespace of their own joined only to the device stand-in's (stubs/devices/run-with-devices.sh),
+# so that no packet reaches this machine's network.
 set -e
 cd "$(dirname "$0")"
 dotnet build Tests.vbproj -nologo -v q -clp:ErrorsOnly
@@ -9,7 +10,7 @@ runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 cd bin/Debug/net48
 rm -f results.xml
 export MONO_IOMAP=all
-unshare -n bash -c 'ip link set lo up && exec xvfb-run -a mono "$0" Tests.dll -noappdomain -parallel none -xml results.xml "$@"' "$runner" "$@" || status=$?
+../../../../stubs/devices/run-with-devices.sh bash -c 'exec xvfb-run -a mono "$0" Tests.dll -noappdomain -parallel none -xml results.xml "$@"' "$runner" "$@" || status=$?
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
 a = ET.parse('results.xml').getroot().find('assembly')

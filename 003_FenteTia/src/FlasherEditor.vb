@@ -31,7 +31,7 @@ Public Class FlasherEditor
     Public Aux2 As Integer = 0
     Public Aux3 As Integer = 0
     Public Aux4 As Integer = 0
-    Dim AuxTypes() As String
+    Dim AuxTypes() As String = New SoftwareList().GetDisplayAUXTypes
     Public Extras As String
     Dim ColourFocus As Integer = -1
 
@@ -191,7 +191,6 @@ Public Class FlasherEditor
         FlasherThreadRun = True
         FlasherThread.Start()
         GreenLight.Visible = True
-        BatteryConfig.Items.Clear()
         Me.Text = HeaderName
         VersionValue.ReadOnly = True
         VersionValue.Text = Version

@@ -61,7 +61,7 @@ Public Class ManualControllerEditor
         MAC5.Text = arrMAC(4)
         MAC6.Text = arrMAC(5)
 
-        Dim arrIPAdd() As String = Split(IPAddr, ".")
+        Dim arrIPAdd() As String = Strings.Split(IPAddr, ".")
 
         IPAdd1.Text = arrIPAdd(0)
         IPAdd2.Text = arrIPAdd(1)
@@ -153,7 +153,7 @@ Public Class ManualControllerEditor
                 System.Console.WriteLine(ex.Message)
             End Try
 
-            Dim arrIPAdd() As String = Split(IPAddr, ".")
+            Dim arrIPAdd() As String = Strings.Split(IPAddr, ".")
 
             Me.Invoke(New MethodInvoker(Sub()
                                         End Sub))
@@ -311,7 +311,7 @@ Public Class ManualControllerEditor
         If num < 0 Or num > 254 Or sender.text = "" Then
 
 
-            Dim arrIPAddr() As String = Split(IPAddr, ".")
+            Dim arrIPAddr() As String = Strings.Split(IPAddr, ".")
 
             If sender Is IPAdd1 Then
 
