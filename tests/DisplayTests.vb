@@ -47,7 +47,10 @@ Public Class DisplayTests
     ''' into the box's text field first.
     ''' </summary>
     Private Shared Function Answer(ParamArray Replies As String()) As Timer
-        Dim Queue As New Queue(Of String)(Replies)
+        Return Answer(New Queue(Of String)(Replies))
+    End Function
+
+    Private Shared Function Answer(Queue As Queue(Of String)) As Timer
         Dim Answerer As New Timer With {.Interval = 100}
         AddHandler Answerer.Tick, Sub()
                                       Dim Box As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
@@ -118,15 +121,20 @@ Public Class DisplayTests
     End Sub
 
     <Fact>
-    Public Sub ADeviceThatStopsAnsweringDropsOff()
+    Public Sub AnOldDeviceWarnsOnceAndASilentOneDropsOff()
         Dim Window As Form1 = OpenWindow()
         Try
-            ' A device that answers once, from this host, and never again.
-            Using Once As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
-                Dim Answer As Byte() = System.Text.Encoding.ASCII.GetBytes("$Device|RaceDisplay|1.2.0|50|LC|0|No|00,04,A3,0A,00,09|0|No|0|0|0|0|")
-                Once.Send(Answer, Answer.Length, "127.0.0.1", 11000)
+            ' A device older than the minimum version that answers twice, from this host, then never
+            ' again: one warning is shown and answered.
+            Dim Replies As New Queue(Of String)({"OK", "OK"})
+            Using Answerer As Timer = Answer(Replies), Once As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+                Dim Old As Byte() = System.Text.Encoding.ASCII.GetBytes("$Device|RaceDisplay|1.1.0|50|LC|0|No|00,04,A3,0A,00,09|0|No|0|0|0|0|")
+                Once.Send(Old, Old.Length, "127.0.0.1", 11000)
+                Assert.True(WaitFor(Function() Window.Displays.Items.ContainsKey("127.0.0.1") AndAlso Replies.Count = 1))
+                Once.Send(Old, Old.Length, "127.0.0.1", 11000)
+                WaitFor(Function() Replies.Count = 0, 1)
             End Using
-            Assert.True(WaitFor(Function() Window.Displays.Items.ContainsKey("127.0.0.1")))
+            Assert.Equal(1, Replies.Count)
             Window.TickCount += 10
             Window.DisplayRefresher.Interval = 100
             Assert.True(WaitFor(Function() Not Window.Displays.Items.ContainsKey("127.0.0.1") AndAlso Window.Displays.Items.Count = 4))
