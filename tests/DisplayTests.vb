@@ -18,9 +18,9 @@ Public Class DisplayTests
         End Using
     End Function
 
-    ''' <summary>Pumps the window until Condition holds, for at most five seconds.</summary>
-    Private Shared Function WaitFor(Condition As Func(Of Boolean)) As Boolean
-        Dim Until As Date = Now.AddSeconds(5)
+    ''' <summary>Pumps the window until Condition holds, for at most Seconds.</summary>
+    Private Shared Function WaitFor(Condition As Func(Of Boolean), Optional Seconds As Double = 5) As Boolean
+        Dim Until As Date = Now.AddSeconds(Seconds)
         While Now < Until
             Application.DoEvents()
             If Condition() Then Return True
