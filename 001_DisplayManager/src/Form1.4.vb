@@ -407,7 +407,7 @@ Partial Public Class Form1
     Private Sub SecondTick_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles SecondTick.Tick
         If PrimaryDC > 0 Then PrimaryDC -= 1
         If SecondaryDC > 0 Then SecondaryDC -= 1
-        If MCDCTimer > 0 Then MCDCTimer -= 1
+        MCDCCountdown()
         DisplayInToolStrip.Text = "DisplayIn: " & If(Not IsNothing(ThreadReceive) AndAlso ThreadReceive.IsAlive, "Running", "Stopped")
         DisplayOutToolStrip.Text = "DisplayOut: " & If(Not IsNothing(DisplayOutThread) AndAlso DisplayOutThread.IsAlive, "Running", "Stopped")
         TimerToolStrip.Text = "Timer1: " & Now.ToLongTimeString

@@ -7,10 +7,9 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Starts the manual controller receiver on MCRcvPort and reads the display settings.
+    ''' Starts the manual controller receiver on MCRcvPort.
     ''' </summary>
     Private Sub ManualController_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        ReadDisplaySettings()
         ' Seconds a chosen controller may stay quiet before it is shown disconnected.
         MCDCTimeout = 10
         NotifyIcon1.Icon = Icon
@@ -98,38 +97,14 @@ Partial Public Class Form1
         ShowMCConnected(False)
     End Sub
 
-    ''' <summary>
-    ''' Puts the saved display settings into the window: the colours, battery names and thresholds,
-    ''' the Set button counts and the number of positions.
-    ''' </summary>
-    Private Sub ReadDisplaySettings()
-        ManualControlColour = My.Settings.MCColour
-        BatteryLowColour = My.Settings.BatteryLowColour
-        BatteryMedColour = My.Settings.BatteryMedColour
-        BatteryHighColour = My.Settings.BatteryHighColour
-        BrightColour = My.Settings.BrightColour
-        BlankColour = My.Settings.BlankDisplayColour
-        BatteryType1 = My.Settings.BatteryType1
-        BatteryType2 = My.Settings.BatteryType2
-        BatteryType3 = My.Settings.BatteryType3
-        BatteryType4 = My.Settings.BatteryType4
-        BatteryLowThres = My.Settings.BatteryLow
-        BatteryHighThres = My.Settings.BatteryHigh
-        BTN1Count = My.Settings.Set1BTNCount
-        BTN2Count = My.Settings.Set2BTNCount
-        BTN3Count = My.Settings.Set3BTNCount
-        Set1BTN.Text = "Set " & BTN1Count
-        Set2BTN.Text = "Set " & BTN2Count
-        Set3BTN.Text = "Set " & BTN3Count
-        NumberofRacers = My.Settings.Racers
-        If MCClientConnected Then GroupBox4.BackColor = ManualControlColour
-    End Sub
-
     Private Sub DisplaySettingsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DisplaySettingsToolStripMenuItem.Click
         Using SettingsForm As New Display_Settings
             SettingsForm.ShowDialog()
             ' returnstring is set only when the settings were saved.
-            If SettingsForm.returnstring = "1" Then ReadDisplaySettings()
+            If SettingsForm.returnstring = "1" Then
+                LoadSettings()
+                If MCClientConnected Then GroupBox4.BackColor = ManualControlColour
+            End If
         End Using
     End Sub
 
