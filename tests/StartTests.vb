@@ -50,20 +50,33 @@ End Class
 
 Public Class RegistrationTests
 
+    ''' <summary>Clicks Activate and returns the message the window answers with.</summary>
+    Private Shared Function Activate(window As Display_Manager.RegisterApp) As String
+        Dim box As Modal = Modal.WatchNext()
+        window.ActivateBTN.PerformClick()
+        box.Wait()
+        ' The activation thread gives the inputs back before the window may close.
+        Dim deadline As Date = Date.Now.AddSeconds(10)
+        While Not window.ActivateBTN.Enabled AndAlso Date.Now < deadline
+            Application.DoEvents()
+        End While
+        Assert.True(window.UsernameTB.Enabled)
+        Return box.Text
+    End Function
+
     <Fact>
-    Public Sub BlankLoginIsRefusedWithItsMessage()
+    Public Sub BlankAndRefusedLoginsGiveTheirMessages()
         Using window As New Display_Manager.RegisterApp With {.Registration = New RegPlug("DisplayManager")}
             window.Show()
-            Dim box As Modal = Modal.WatchNext()
-            window.ActivateBTN.PerformClick()
-            box.Wait()
-            Assert.Contains("Username and/or Password cannot be blank", box.Text)
-            ' The activation thread gives the inputs back before the window may close.
-            Dim deadline As Date = Date.Now.AddSeconds(10)
-            While Not window.ActivateBTN.Enabled AndAlso Date.Now < deadline
-                Application.DoEvents()
-            End While
-            Assert.True(window.UsernameTB.Enabled)
+            Assert.Contains("Username and/or Password cannot be blank", Activate(window))
+            window.UsernameTB.Text = "alice"
+            window.PasswordTB.Text = "secret"
+            Dim server As Process = StandIns.Start("LicenceServer.exe", "127.0.0.1 8000")
+            Try
+                Assert.Contains("Username and/or Password is invalid.", Activate(window))
+            Finally
+                StandIns.Stop(server)
+            End Try
         End Using
     End Sub
 
