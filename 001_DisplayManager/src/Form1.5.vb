@@ -64,85 +64,90 @@ Partial Public Class Form1
         Dim Image As PictureBox = If(StringIn = 0, PrimaryImage, SecondaryImage)
         Dim Side As String = If(StringIn = 0, "Primary", "Secondary")
         Dim Buffer As [Byte]() = New [Byte](5000) {}
-        UpdateStripText(Strip, Side & ": Running")
-        While FeedRun(StringIn)
-            Dim Client As New TcpClient()
-            If StringIn = 0 Then PrimarytcpClient = Client Else SecondarytcpClient = Client
-            Dim State As String = "Refused"
-            Try
-                UpdateStripText(Orbits, "Orbits" & Side.Substring(0, 3) & ": Connecting")
-                Client.Connect(Args(1), OrbitsPort)
-                Dim Stream As NetworkStream = Client.GetStream()
+        ' The outer Try keeps a form closing under this thread from raising here.
+        Try
+            UpdateStripText(Strip, Side & ": Running")
+            While FeedRun(StringIn)
+                Dim Client As New TcpClient()
+                If StringIn = 0 Then PrimarytcpClient = Client Else SecondarytcpClient = Client
+                Dim State As String = "Refused"
+                Try
+                    UpdateStripText(Orbits, "Orbits" & Side.Substring(0, 3) & ": Connecting")
+                    Client.Connect(Args(1), OrbitsPort)
+                    Dim Stream As NetworkStream = Client.GetStream()
+                    If StringIn = 0 Then
+                        PrimaryNetworkStream = Stream
+                        PrimaryConnected = True
+                        PrimaryDC = 5
+                    Else
+                        SecondaryNetworkStream = Stream
+                        SecondaryConnected = True
+                        SecondaryDC = 5
+                    End If
+                    State = "Dropped"
+                    Dim Live As Boolean = False
+                    Dim NextSecond As Date = Now.AddSeconds(1)
+                    Dim Data As String = ""
+                    While FeedRun(StringIn)
+                        ' The feed is live while the DC countdown, restarted at 5 by each changed
+                        ' $F record, has not run out.
+                        If Live <> (If(StringIn = 0, PrimaryDC, SecondaryDC) > 0) Then
+                            Live = Not Live
+                            UpdateStripText(Orbits, "Orbits" & Side.Substring(0, 3) & If(Live, ": Connected", ": No Data"))
+                            UpdateImage(Image, If(Live, My.Resources.greenflag, My.Resources.yellowflag))
+                        End If
+                        If Client.Client.Poll(200000, SelectMode.SelectRead) Then
+                            Dim i As Integer = Stream.Read(Buffer, 0, Buffer.Length)
+                            If i = 0 Then Exit While
+                            Data &= System.Text.Encoding.ASCII.GetString(Buffer, 0, i)
+                            Dim Lines As String() = Split(Data, vbCrLf)
+                            ' The last piece has no CRLF yet and waits for the next read.
+                            Data = Lines(Lines.Length - 1)
+                            For n As Integer = 0 To Lines.Length - 2
+                                If InStr(Lines(n), "$") = 1 Then
+                                    Try
+                                        RecordManager(Lines(n), StringIn)
+                                    Catch ex As Exception
+                                        Console.WriteLine(ex.Message)
+                                        If StringIn = 0 Then PrimaryThreadErrorCount += 1 Else SecondaryThreadErrorCount += 1
+                                    End Try
+                                End If
+                            Next
+                        End If
+                        If Now >= NextSecond Then
+                            NextSecond = Now.AddSeconds(1)
+                            If StringIn = 0 And PrimaryDC > 0 Then PrimaryDC -= 1
+                            If StringIn = 1 And SecondaryDC > 0 Then SecondaryDC -= 1
+                        End If
+                    End While
+                Catch ex As Exception
+                    Console.WriteLine(ex.Message)
+                End Try
+                Client.Close()
                 If StringIn = 0 Then
-                    PrimaryNetworkStream = Stream
-                    PrimaryConnected = True
-                    PrimaryDC = 5
+                    PrimaryConnected = False
+                    PrimaryNetworkStream = Nothing
+                    PrimaryDC = 0
                 Else
-                    SecondaryNetworkStream = Stream
-                    SecondaryConnected = True
-                    SecondaryDC = 5
+                    SecondaryConnected = False
+                    SecondaryNetworkStream = Nothing
+                    SecondaryDC = 0
                 End If
-                State = "Dropped"
-                Dim Live As Boolean = False
-                Dim NextSecond As Date = Now.AddSeconds(1)
-                Dim Data As String = ""
-                While FeedRun(StringIn)
-                    ' The feed is live while the DC countdown, restarted at 5 by each changed
-                    ' $F record, has not run out.
-                    If Live <> (If(StringIn = 0, PrimaryDC, SecondaryDC) > 0) Then
-                        Live = Not Live
-                        UpdateStripText(Orbits, "Orbits" & Side.Substring(0, 3) & If(Live, ": Connected", ": No Data"))
-                        UpdateImage(Image, If(Live, My.Resources.greenflag, My.Resources.yellowflag))
-                    End If
-                    If Client.Client.Poll(200000, SelectMode.SelectRead) Then
-                        Dim i As Integer = Stream.Read(Buffer, 0, Buffer.Length)
-                        If i = 0 Then Exit While
-                        Data &= System.Text.Encoding.ASCII.GetString(Buffer, 0, i)
-                        Dim Lines As String() = Split(Data, vbCrLf)
-                        ' The last piece has no CRLF yet and waits for the next read.
-                        Data = Lines(Lines.Length - 1)
-                        For n As Integer = 0 To Lines.Length - 2
-                            If InStr(Lines(n), "$") = 1 Then
-                                Try
-                                    RecordManager(Lines(n), StringIn)
-                                Catch ex As Exception
-                                    Console.WriteLine(ex.Message)
-                                    If StringIn = 0 Then PrimaryThreadErrorCount += 1 Else SecondaryThreadErrorCount += 1
-                                End Try
-                            End If
-                        Next
-                    End If
-                    If Now >= NextSecond Then
-                        NextSecond = Now.AddSeconds(1)
-                        If StringIn = 0 And PrimaryDC > 0 Then PrimaryDC -= 1
-                        If StringIn = 1 And SecondaryDC > 0 Then SecondaryDC -= 1
-                    End If
-                End While
-            Catch ex As Exception
-                Console.WriteLine(ex.Message)
-            End Try
-            Client.Close()
-            If StringIn = 0 Then
-                PrimaryConnected = False
-                PrimaryNetworkStream = Nothing
-                PrimaryDC = 0
-            Else
-                SecondaryConnected = False
-                SecondaryNetworkStream = Nothing
-                SecondaryDC = 0
-            End If
-            If Not FeedRun(StringIn) Then State = "Disconnected"
-            UpdateStripText(Orbits, "Orbits" & Side.Substring(0, 3) & ": " & State)
-            UpdateImage(Image, My.Resources.redflag)
-            If FeedRun(StringIn) And If(StringIn = 0, PrimaryReconnect.Checked, SecondaryReconnect.Checked) Then
-                Thread.Sleep(2000)
-            ElseIf FeedRun(StringIn) Then
-                ' No reconnect: the side stops as if Disconnect had been clicked.
-                If StringIn = 0 Then PrimaryThreadRun = False Else SecondaryThreadRun = False
-                UpdateText(If(StringIn = 0, PrimaryButton, SecondaryButton), "Connect")
-            End If
-        End While
-        UpdateStripText(Strip, Side & ": Stopped")
+                If Not FeedRun(StringIn) Then State = "Disconnected"
+                UpdateStripText(Orbits, "Orbits" & Side.Substring(0, 3) & ": " & State)
+                UpdateImage(Image, My.Resources.redflag)
+                If FeedRun(StringIn) And If(StringIn = 0, PrimaryReconnect.Checked, SecondaryReconnect.Checked) Then
+                    Thread.Sleep(2000)
+                ElseIf FeedRun(StringIn) Then
+                    ' No reconnect: the side stops as if Disconnect had been clicked.
+                    If StringIn = 0 Then PrimaryThreadRun = False Else SecondaryThreadRun = False
+                    UpdateText(If(StringIn = 0, PrimaryButton, SecondaryButton), "Connect")
+                End If
+            End While
+            UpdateStripText(Strip, Side & ": Stopped")
+        Catch ex As Exception
+            Console.WriteLine(ex.Message)
+        End Try
     End Sub
 
     ''' <summary>
@@ -283,7 +288,11 @@ Partial Public Class Form1
     End Function
 
     Private Sub CheckRecord()
-        ProcessRecords.CheckFastTime(t_StringIn, Val(t_Laps), t_Time, t_ClassList, t_Car)
+        Try
+            ProcessRecords.CheckFastTime(t_StringIn, Val(t_Laps), t_Time, t_ClassList, t_Car)
+        Catch ex As Exception
+            Console.WriteLine(ex.Message)
+        End Try
     End Sub
 
     ''' <summary>

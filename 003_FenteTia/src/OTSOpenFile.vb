@@ -144,7 +144,6 @@ Public Module OTSOpenFile
             End Using
 
             Console.Write(list)
-            Console.ReadLine()
 
             Return list
         Catch ex As Exception

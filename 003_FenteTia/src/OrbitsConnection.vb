@@ -418,15 +418,15 @@ Public Class OrbitsConnection
 
         Dim strSplit() As String
         ' This splits on the quote character, not on commas, so index 1 is the text inside the
-        ' first pair of quotes.
+        ' first pair of quotes and 3 and 5 the next two (the even ones are the commas between).
         strSplit = Split(JMessage, Chr(34))
         Dim N As String = ""
         For ix As Integer = 0 To strSplit.Count - 1
             strSplit(ix) = strSplit(ix).Replace(Chr(34), "")
         Next
         N = strSplit(1) & "," _
-          & strSplit(2) & "," _
-          & strSplit(3) & ","
+          & strSplit(3) & "," _
+          & strSplit(5) & ","
         For Each A As Action(Of String) In PassingNotify
             A.Invoke(N)
         Next
