@@ -110,6 +110,7 @@ Partial Public Class Form1
                                     Catch ex As Exception
                                         Console.WriteLine(ex.Message)
                                         If StringIn = 0 Then PrimaryThreadErrorCount += 1 Else SecondaryThreadErrorCount += 1
+                                        UpdateStripText(Strip, Side & ": Running, errors " & If(StringIn = 0, PrimaryThreadErrorCount, SecondaryThreadErrorCount))
                                     End Try
                                 End If
                             Next
@@ -124,6 +125,8 @@ Partial Public Class Form1
                     Console.WriteLine(ex.Message)
                 End Try
                 Client.Close()
+                ' A reader the side has already replaced leaves the side to the new one.
+                If Thread.CurrentThread IsNot If(StringIn = 0, PrimaryThread, SecondaryThread) Then Return
                 If StringIn = 0 Then
                     PrimaryConnected = False
                     PrimaryNetworkStream = Nothing
