@@ -68,11 +68,13 @@ Public Class FeedTests
         Return A.GetPixel(A.Width \ 2, A.Height \ 2) = B.GetPixel(B.Width \ 2, B.Height \ 2)
     End Function
 
+    Private Const SecondRace As String = "track Second Park 1.200" & vbLf & "run 3 Open Practice" & vbLf & "class 4 Karts" & vbLf &
+        "competitor 5 5 222 4 Sam Lee" & vbLf & "heartbeat 9999 Green" & vbLf & "pass 5 00:00:52.100" & vbLf & "heartbeat 9999 Green" & vbLf
+
     <Fact>
     Public Sub BothSidesFollowTheirServersAndDisconnect()
         StartServer("127.0.0.1", Race)
-        StartServer("127.0.0.2", "track Second Park 1.200" & vbLf & "run 3 Open Practice" & vbLf & "class 4 Karts" & vbLf &
-                    "competitor 5 5 222 4 Sam Lee" & vbLf & "heartbeat 9999 Green" & vbLf & "pass 5 00:00:52.100" & vbLf & "heartbeat 9999 Green" & vbLf)
+        StartServer("127.0.0.2", SecondRace)
         Dim Main As Form1 = NewMainWindow()
         Main.PrimaryAutoTT.Checked = True
         Main.SecondaryAutoTT.Checked = True
@@ -107,6 +109,32 @@ Public Class FeedTests
         Assert.Equal("OrbitsPri: Disconnected", Main.OrbitsPri.Text)
         Assert.Equal("Connect", Main.PrimaryButton.Text)
         Assert.Equal("OrbitsSec: Connected", Main.OrbitsSec.Text)
+    End Sub
+
+    ''' <summary>What the device stand-in has printed (stubs/devices/run-with-devices.sh).</summary>
+    Private Shared Function DisplaysReceived() As String
+        Using Reader As New StreamReader(New FileStream(Environment.GetEnvironmentVariable("DEVICES_LOG"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Return Reader.ReadToEnd()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub TheDisplaysFollowThePreferredConnectedSide()
+        StartServer("127.0.0.1", Race)
+        StartServer("127.0.0.2", SecondRace)
+        Dim Main As Form1 = NewMainWindow()
+        Main.PrimaryIP.Text = "127.0.0.1"
+        Main.SecondaryIP.Text = "127.0.0.2"
+        Main.PrimaryButton.PerformClick()
+        Main.SecondaryButton.PerformClick()
+        Assert.True(Pump(Function() Main.PrimaryLaps.Text = "Laps: 1" And Main.SecondaryLaps.Text = "Laps: --"))
+        Main.SetPrimaryBTN.PerformClick()
+        Dim Mark As Integer = DisplaysReceived().Length
+        Main.SecondaryPrefer.Checked = True
+        Assert.True(Pump(Function() DisplaysReceived().Substring(Mark).Contains("got: $RaceData|9999|")))
+        Mark = DisplaysReceived().Length
+        Main.PrimaryPrefer.Checked = True
+        Assert.True(Pump(Function() DisplaysReceived().Substring(Mark).Contains("got: $RaceData|1|")))
     End Sub
 
     <Fact>

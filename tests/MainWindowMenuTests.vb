@@ -77,7 +77,7 @@ Public Class MainWindowMenuTests
     End Sub
 
     <Fact>
-    Public Sub HandControllerLapsAndFlagReachTheManualControllerGroup()
+    Public Sub HandControllerLapsAndFlagReachTheManualControllerGroupAndTheDisplays()
         Dim Window As Form1 = ShownForm1()
         Dim Controller As Process = StartHandController(12, "Green")
         Try
@@ -93,6 +93,13 @@ Public Class MainWindowMenuTests
             Assert.Equal("IP Addr: 127.0.0.1", Window.MCIPAddr.Text)
             Assert.Equal(Saved.MCColour, Window.GroupBox4.BackColor)
             Assert.Equal("12", GetType(Form1).GetField("MCLapsIn", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Window))
+            ' With the Manual source chosen, its laps and flag go out to the displays.
+            Dim Log As String = Environment.GetEnvironmentVariable("DEVICES_LOG")
+            Dim Mark As Long = New FileInfo(Log).Length
+            Window.SetManualBTN.PerformClick()
+            Dim Received As Func(Of String) = Function() File.ReadAllText(Log).Substring(CInt(Mark))
+            PumpUntil(Function() Received().Contains("got: $RaceData|12||||Green|"))
+            Assert.Contains("got: $RaceData|12||||Green|", Received())
         Finally
             Controller.Kill()
             Window.Close()

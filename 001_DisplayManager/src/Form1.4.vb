@@ -333,12 +333,15 @@ Partial Public Class Form1
         Dim Data As String()
         Dim Tower As String() = BlankTowerArray
         Select Case ToDisplay
-            Case 0
-                Data = PrimaryArray
-                If Not IsNothing(PrimaryTowerArray) Then Tower = PrimaryTowerArray
-            Case 1
-                Data = SecondaryArray
-                If Not IsNothing(SecondaryTowerArray) Then Tower = SecondaryTowerArray
+            Case 0, 1
+                ' Prefer: the preferred side is followed while it is connected; Tower Qual sends the
+                ' qualifying order.
+                Dim Side As Integer = ToDisplay
+                If PrimarySetPrefered And PrimaryConnected Then Side = 0
+                If SecondarySetPrefered And SecondaryConnected Then Side = 1
+                Data = If(Side = 0, PrimaryArray, SecondaryArray)
+                Dim Towers As String() = If(Side = 0, If(PrimaryQualCheck.Checked, PrimaryTowerArrayQual, PrimaryTowerArray), If(SecondaryQualCheck.Checked, SecondaryTowerArrayQual, SecondaryTowerArray))
+                If Not IsNothing(Towers) Then Tower = Towers
             Case 2
                 Data = {InternalLaps.ToString, "", "", "", InternalFlagNames(InternalFlag)}
             Case Else

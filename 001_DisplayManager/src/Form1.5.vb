@@ -33,6 +33,8 @@ Partial Public Class Form1
         End If
     End Sub
 
+    Private ReadOnly CheckLock As New Object
+
     Private Sub SecondaryButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SecondaryButton.Click
         If SecondaryButton.Text = "Connect" Then
             ' FStringMessageManager reads PrimaryThread.IsAlive for every secondary packet.
@@ -86,7 +88,6 @@ Partial Public Class Form1
                     End If
                     State = "Dropped"
                     Dim Live As Boolean = False
-                    Dim NextSecond As Date = Now.AddSeconds(1)
                     Dim Data As String = ""
                     While FeedRun(StringIn)
                         ' The feed is live while the DC countdown, restarted at 5 by each changed
@@ -114,11 +115,6 @@ Partial Public Class Form1
                                     End Try
                                 End If
                             Next
-                        End If
-                        If Now >= NextSecond Then
-                            NextSecond = Now.AddSeconds(1)
-                            If StringIn = 0 And PrimaryDC > 0 Then PrimaryDC -= 1
-                            If StringIn = 1 And SecondaryDC > 0 Then SecondaryDC -= 1
                         End If
                     End While
                 Catch ex As Exception
@@ -234,16 +230,19 @@ Partial Public Class Form1
                 ' the track records, on a thread of its own so that a New Record prompt doesn't
                 ' stall this reader. One check runs at a time.
                 Dim Car As String() = CarDetails(Fields(1), StringIn)
-                If Car(1) <> "" And (t Is Nothing OrElse Not t.IsAlive) Then
-                    t_StringIn = StringIn
-                    t_Time = Fields(2)
-                    t_ClassList = Car(1)
-                    t_Car = Car(0)
-                    t_Laps = If(StringIn = 0, PrimaryArray(0), SecondaryArray(0))
-                    t = New Thread(AddressOf CheckRecord)
-                    t.IsBackground = True
-                    t.Start()
-                End If
+                ' Both readers come here, so the check thread and its fields are taken under a lock.
+                SyncLock CheckLock
+                    If Car(1) <> "" And (t Is Nothing OrElse Not t.IsAlive) Then
+                        t_StringIn = StringIn
+                        t_Time = Fields(2)
+                        t_ClassList = Car(1)
+                        t_Car = Car(0)
+                        t_Laps = If(StringIn = 0, PrimaryArray(0), SecondaryArray(0))
+                        t = New Thread(AddressOf CheckRecord)
+                        t.IsBackground = True
+                        t.Start()
+                    End If
+                End SyncLock
             Case "$I"
                 ResetSide(StringIn)
         End Select
