@@ -62,7 +62,7 @@ Public Class ADPlug
             Dim Identifier As String = ""
             If orgUnitExt = "" Then
                 Identifier = "LDAP://" & _Server
-            ElseIf orgUnitExt.StartsWith("LDAP://") Then
+            ElseIf orgUnitExt.StartsWith("LDAP://", StringComparison.OrdinalIgnoreCase) Then
                 Identifier = orgUnitExt
             ElseIf Not orgUnitExt.StartsWith("/") Then
                 'relative path
@@ -558,7 +558,7 @@ Public Class ADPlug
             If GroupName.StartsWith("CN=") Then grnm = grnm.Replace("CN=", "")
 
             Dim r As SearchResultCollection = New DirectorySearcher(entry) With {
-            .Filter = "(&(objectClass=group) (cn=" & EscapeLdapFilterValue(grnm) & "))"
+            .Filter = "(&(objectClass=group)(cn=" & EscapeLdapFilterValue(grnm) & "))"
             }.FindAll()
 
             If r.Count > 0 Then
@@ -602,7 +602,7 @@ Public Class ADPlug
             Dim entry As DirectoryEntry = GetDirectoryEntry()
             Dim person As DirectoryEntry = GetUserAsDE(Username, False)
             Dim Res As SearchResultCollection = New DirectorySearcher(entry) With {
-            .Filter = "(&(objectClass=group) (cn=" & EscapeLdapFilterValue(GroupName) & "))"
+            .Filter = "(&(objectClass=group)(cn=" & EscapeLdapFilterValue(GroupName) & "))"
             }.FindAll
             If Res.Count > 0 Then
                 Dim dirobj As DirectoryEntry = GetDirectoryEntry(Res(0).Path)
