@@ -9,6 +9,13 @@ dotnet build Tests.vbproj -nologo -v q -clp:ErrorsOnly
 packages=$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: *//')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 cd bin/Debug/net48
+# A copy of the runner whose config keeps an exception in a background thread from ending the run:
+# mono's LDAP client (System.DirectoryServices) lets its reader thread throw when a connection
+# closes under it.
+mkdir -p runner
+cp "$(dirname "$runner")"/* runner/
+sed -i 's|<runtime>|<runtime>\n    <legacyUnhandledExceptionPolicy enabled="1" />|' runner/xunit.console.exe.config
+runner=runner/xunit.console.exe
 rm -f results.xml
 export MONO_IOMAP=all
 bash ../../../../stubs/hosts.sh ../../../../stubs/devices/run-with-devices.sh bash -c 'exec xvfb-run -a mono "$0" Tests.dll -noappdomain -parallel none -xml results.xml "$@"' "$runner" "$@" || status=$?
