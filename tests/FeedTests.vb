@@ -211,7 +211,10 @@ Public Class FeedTests
     ''' </summary>
     Private Function RecordFile(Main As Form1, ByRef Track As String, Records As String) As String
         Track = "Feed " & Guid.NewGuid().ToString("N")
-        Dim Name As String = Main.RecordsFilelocation & Track & ".2.500.txt"
+        ' ProcessRecords takes the records folder once, when it is first used.
+        Dim Folder As String = GetType(ProcessRecords).GetField("Filelocation", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Directory.CreateDirectory(Folder)
+        Dim Name As String = Folder & Track & ".2.500.txt"
         File.WriteAllText(Name, Records)
         TempFiles.Add(Name)
         Return Name
