@@ -209,7 +209,7 @@ Public Class FeedTests
     ''' <summary>
     ''' A track record file in the main window's records folder, named for a new track.
     ''' </summary>
-    Private Function RecordFile(Main As Form1, ByRef Track As String, Records As String) As String
+    Private Function RecordFile(ByRef Track As String, Records As String) As String
         Track = "Feed " & Guid.NewGuid().ToString("N")
         ' ProcessRecords takes the records folder once, when it is first used.
         Dim Folder As String = GetType(ProcessRecords).GetField("Filelocation", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
@@ -224,7 +224,7 @@ Public Class FeedTests
     Public Sub FastLapIsSavedWithAutoUpdateAndNotWhileNewRecordsAreDisabled()
         Dim Main As Form1 = NewMainWindow()
         Dim Track As String = ""
-        Dim Records As String = RecordFile(Main, Track, "0,00:01:30.000,01-01-2020,Formula Ford,3" & vbLf & "0,00:01:20.000,01-01-2020,Sports Sedans,4" & vbLf)
+        Dim Records As String = RecordFile(Track, "0,00:01:30.000,01-01-2020,Formula Ford,3" & vbLf & "0,00:01:20.000,01-01-2020,Sports Sedans,4" & vbLf)
         StartServer("127.0.0.1", Race.Replace("Test Raceway", Track))
         Main.EnableAutoUpdateToolStripMenuItem.PerformClick()
         Main.DisableNewRecordsToolStripMenuItem.PerformClick()
@@ -246,7 +246,7 @@ Public Class FeedTests
     Public Sub ClubTransponderGivesAnUnknownCarItsNumberAndClass()
         Dim Main As Form1 = NewMainWindow()
         Dim Track As String = ""
-        Dim Records As String = RecordFile(Main, Track, "0,00:01:30.000,01-01-2020,Formula Ford,3" & vbLf)
+        Dim Records As String = RecordFile(Track, "0,00:01:30.000,01-01-2020,Formula Ford,3" & vbLf)
         Dim Club As String = TempFile("No" & vbTab & "Class" & vbLf & "99" & vbTab & "Formula Ford" & vbTab & "Kim" & vbTab & "Ray" &
                                       New String(vbTab, 3) & "5550001" & New String(vbTab, 9) & vbLf)
         ' Answers the open file dialog with the club file.
