@@ -18,6 +18,9 @@ sed -i 's|<runtime>|<runtime>\n    <legacyUnhandledExceptionPolicy enabled="1" /
 runner=runner/xunit.console.exe
 rm -f results.xml
 export MONO_IOMAP=all
+# A home of its own, so that what a run leaves there (the programs' saved settings, the last folder
+# of mono's file dialog) does not reach the next run.
+export HOME=$(mktemp -d)
 bash ../../../../stubs/hosts.sh ../../../../stubs/devices/run-with-devices.sh bash -c 'exec xvfb-run -a mono "$0" Tests.dll -noappdomain -parallel none -xml results.xml "$@"' "$runner" "$@" || status=$?
 [ -s results.xml ] || { echo "the test run ended without results"; exit 1; }
 python3 - <<'PY'
