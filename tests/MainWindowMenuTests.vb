@@ -231,21 +231,55 @@ Public Class MainWindowMenuTests
         End Try
     End Sub
 
+    ''' <summary>The command lines of the processes started from Folder, by process id.</summary>
+    Private Shared Function Updaters(Folder As String) As Dictionary(Of Integer, String)
+        Dim Found As New Dictionary(Of Integer, String)
+        For Each Proc As String In Directory.GetDirectories("/proc")
+            Try
+                Dim CommandLine As String = File.ReadAllText(Proc & "/cmdline")
+                If CommandLine.Contains(Folder) Then Found.Add(Integer.Parse(Path.GetFileName(Proc)), CommandLine)
+            Catch ex As Exception
+            End Try
+        Next
+        Return Found
+    End Function
+
     <Fact>
     Public Sub CheckForUpdatesStartsTheUpdaterFromTheLicenceFolder()
         Dim Window As Form1 = ShownForm1()
         Dim Folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        Dim Server As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         Directory.CreateDirectory(Folder)
+        Server.Start()
         Try
-            ' An updater that only leaves a mark beside itself.
-            File.WriteAllText(Path.Combine(Folder, "AutoUpdater.exe"), "#!/bin/sh" & vbLf & "touch ""$(dirname ""$0"")/started""" & vbLf)
-            Process.Start("chmod", "+x " & Path.Combine(Folder, "AutoUpdater.exe")).WaitForExit()
+            ' The licence folder as the splash leaves it: the updater, the zip library and update.ini,
+            ' here pointed at a server of the test's own.
+            Dim Built As String = Path.GetDirectoryName(GetType(Form1).Assembly.Location)
+            For Each Name As String In {"AutoUpdater.exe", "Ionic.Utils.Zip.dll"}
+                File.Copy(Path.Combine(Built, Name), Path.Combine(Folder, Name))
+            Next
+            Dim Ini As New INI(Path.Combine(Folder, "update.ini"))
+            Ini.WriteString("Updates", "AppDir", Built)
+            Ini.WriteString("Updates", "Process", "DisplayManager")
+            Ini.WriteString("Updates", "BaseWebAddress", "http://127.0.0.1:" & CType(Server.LocalEndpoint, Net.IPEndPoint).Port & "/")
             Window.Registration = New RegPlug("DisplayManager")
             Window.Registration._FileLocation = Folder
             Window.CheckForUpdatesToolStripMenuItem.PerformClick()
-            PumpUntil(Function() File.Exists(Path.Combine(Folder, "started")))
-            Assert.True(File.Exists(Path.Combine(Folder, "started")))
+            ' The updater's window, made and loaded, asks for the versions of the product it read there.
+            Dim Asked As Threading.Tasks.Task(Of Net.Sockets.TcpClient) = Server.AcceptTcpClientAsync()
+            Assert.True(Asked.Wait(20000))
+            Using Reader As New StreamReader(Asked.Result.GetStream())
+                Assert.Equal("GET /DisplayManager/versions.txt HTTP/1.1", Reader.ReadLine())
+            End Using
+            ' mono looks for the updater's DLLs (Ionic.Utils.Zip.dll, for an install) in the folder of
+            ' the path it was started by, up to its last "/".
+            Dim Started As String = Updaters(Folder).Values.Single().Split(Chr(0)).Single(Function(a) a.EndsWith("AutoUpdater.exe"))
+            Assert.Equal(Folder, Started.Substring(0, Started.LastIndexOf("/"c)))
         Finally
+            Server.Stop()
+            For Each Id As Integer In Updaters(Folder).Keys
+                Process.GetProcessById(Id).Kill()
+            Next
             Window.Close()
             Directory.Delete(Folder, True)
         End Try

@@ -2,7 +2,6 @@ Imports System.IO.Compression
 Imports System.Reflection
 Imports System.Reflection.Emit
 Imports AutoUpdater
-Imports FenteTia
 
 ''' <summary>
 ''' Drives the Updater window against the update server stand-in (stubs/UpdateServer) on 127.0.0.1.
@@ -22,10 +21,12 @@ Public Class UpdaterTests
     Private ReadOnly _Server As Process
     Private ReadOnly _Closer As New Timer With {.Interval = 100}
     Private ReadOnly _Messages As New List(Of String)
+    Private _Started As MethodInfo
 
     Public Sub New()
         Directory.CreateDirectory(_StartDir)
         Directory.CreateDirectory(Path.Combine(_SiteDir, "versions"))
+        WriteLibrary()
         WriteProgram(_AppDir, "1.0.0.0")
         Dim script As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(UpdaterTests).Assembly.Location), "..", "..", "..", "..", "stubs", "UpdateServer", "update_server.py"))
         _Server = Process.Start(New ProcessStartInfo("python3", """" & script & """ """ & Path.Combine(_Root, "site") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
@@ -61,7 +62,25 @@ Public Class UpdaterTests
         End If
     End Sub
 
-    ''' <summary>Writes &lt;folder&gt;\&lt;product&gt;.exe, a program of that file version that only waits.</summary>
+    ''' <summary>Writes &lt;product&gt;Lib.dll into the app folder: its Started() leaves the file "started" there.</summary>
+    Private Sub WriteLibrary()
+        Directory.CreateDirectory(_AppDir)
+        Dim ab As AssemblyBuilder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName(_Proc & "Lib"), AssemblyBuilderAccess.Save, _AppDir)
+        Dim tb As TypeBuilder = ab.DefineDynamicModule(_Proc & "Lib", _Proc & "Lib.dll").DefineType("Lib", TypeAttributes.Public)
+        Dim il As ILGenerator = tb.DefineMethod("Started", MethodAttributes.Public Or MethodAttributes.Static).GetILGenerator()
+        il.Emit(OpCodes.Ldstr, Path.Combine(_AppDir, "started"))
+        il.Emit(OpCodes.Ldstr, "")
+        il.Emit(OpCodes.Call, GetType(File).GetMethod("WriteAllText", {GetType(String), GetType(String)}))
+        il.Emit(OpCodes.Ret)
+        tb.CreateType()
+        ab.Save(_Proc & "Lib.dll")
+        _Started = Assembly.LoadFile(Path.Combine(_AppDir, _Proc & "Lib.dll")).GetType("Lib").GetMethod("Started")
+    End Sub
+
+    ''' <summary>
+    ''' Writes &lt;folder&gt;\&lt;product&gt;.exe, a program of that file version that calls the library beside
+    ''' it, as DisplayManager loads FenteTia.dll from its own folder, then only waits.
+    ''' </summary>
     Private Sub WriteProgram(ByVal Folder As String, ByVal Version As String)
         Directory.CreateDirectory(Folder)
         Dim ab As AssemblyBuilder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName(_Proc), AssemblyBuilderAccess.Save, Folder)
@@ -70,6 +89,7 @@ Public Class UpdaterTests
         Dim tb As TypeBuilder = ab.DefineDynamicModule(_Proc, _Proc & ".exe").DefineType("Program")
         Dim main As MethodBuilder = tb.DefineMethod("Main", MethodAttributes.Public Or MethodAttributes.Static)
         Dim il As ILGenerator = main.GetILGenerator()
+        il.Emit(OpCodes.Call, _Started)
         il.Emit(OpCodes.Ldc_I4_M1)
         il.Emit(OpCodes.Call, GetType(Threading.Thread).GetMethod("Sleep", {GetType(Integer)}))
         il.Emit(OpCodes.Ret)
@@ -174,10 +194,12 @@ Public Class UpdaterTests
         PublishZip("1.2.0.0", "../outside.txt")
         PublishZip("1.1.0.0")
         Dim first As Process = Process.Start(Path.Combine(_AppDir, _Proc & ".exe"))
+        Dim started As String = Path.Combine(_AppDir, "started")
         Dim until As Date = Now.AddSeconds(5)
-        Do Until Running().Contains(first.Id) OrElse Now > until
+        Do Until File.Exists(started) OrElse Now > until
             Threading.Thread.Sleep(20)
         Loop
+        File.Delete(started)
         Using u As Updater = StartUpdater()
             u.InstallBTN.PerformClick()
             Assert.Equal("Update Failed (no changes have been made)", u.NewerLB.Text)
@@ -190,10 +212,12 @@ Public Class UpdaterTests
             Assert.Equal("Completed", u.NewerLB.Text)
             Assert.True(first.WaitForExit(5000))
             Assert.Equal("1.1.0.0", AppVersion())
+            ' The restarted program runs from the app folder, where it finds its library.
             until = Now.AddSeconds(5)
-            Do Until Running().Count > 0 OrElse Now > until
+            Do Until File.Exists(started) OrElse Now > until
                 Threading.Thread.Sleep(20)
             Loop
+            Assert.True(File.Exists(started))
             Assert.Single(Running())
             Assert.Empty(_Messages)
         End Using

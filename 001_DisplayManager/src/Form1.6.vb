@@ -162,7 +162,7 @@ Partial Public Class Form1
     ''' Starts the updater from the licence folder, where the splash screen copied it.
     ''' </summary>
     Private Sub CheckForUpdatesToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CheckForUpdatesToolStripMenuItem.Click
-        Process.Start(Registration._FileLocation & "\AutoUpdater.exe")
+        Process.Start(IO.Path.Combine(Registration._FileLocation, "AutoUpdater.exe"))
     End Sub
 
     Private Sub ClearDefaultsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ClearDefaultsToolStripMenuItem.Click

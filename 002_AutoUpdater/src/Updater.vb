@@ -260,7 +260,7 @@ Public Class Updater
                 NewerLB.Refresh()
 
                 Console.WriteLine(_appdirectory & "\" & _ProcessToKill & ".exe")
-                Process.Start(_appdirectory & "\" & _ProcessToKill & ".exe")
+                Process.Start(IO.Path.Combine(_appdirectory, _ProcessToKill & ".exe"))
                 Exit Sub
             End If
         Catch ex As Exception
