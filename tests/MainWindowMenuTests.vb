@@ -158,6 +158,23 @@ Public Class MainWindowMenuTests
     End Sub
 
     <Fact>
+    Public Sub SettingsSavedAtExitReadBackUnchanged()
+        Dim OldCount As Integer = Saved.Set1BTNCount
+        Try
+            Saved.Set1BTNCount = OldCount + 1
+            Dim Before As Dictionary(Of String, Object) = Saved.Properties.Cast(Of Configuration.SettingsProperty)().ToDictionary(Function(p) p.Name, Function(p) Saved(p.Name))
+            ' As SaveMySettingsOnExit saves them when the program closes; the next start reads them anew.
+            Saved.Save()
+            Dim NextStart As New Display_Manager.My.MySettings
+            For Each Setting In Before
+                Assert.Equal(Setting.Value, NextStart(Setting.Key))
+            Next
+        Finally
+            Saved.Set1BTNCount = OldCount
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub EventBuilderClosesFromItsExitItem()
         Dim Window As Form1 = ShownForm1()
         Try
