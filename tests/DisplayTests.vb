@@ -128,7 +128,7 @@ Public Class DisplayTests
             ' again: one warning is shown and answered.
             Dim Replies As New Queue(Of String)({"OK", "OK"})
             Using Answerer As Timer = Answer(Replies), Once As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
-                Dim Old As Byte() = System.Text.Encoding.ASCII.GetBytes("$Device|RaceDisplay|1.1.0|50|LC|0|No|00,04,A3,0A,00,09|0|No|0|0|0|0|")
+                Dim Old As Byte() = System.Text.Encoding.ASCII.GetBytes("$Device|Laps|1.1.0|50|LC|0|No|00,04,A3,0A,00,09|0|No|0|0|0|0|")
                 Once.Send(Old, Old.Length, "127.0.0.1", 11000)
                 Assert.True(WaitFor(Function() Window.Displays.Items.ContainsKey("127.0.0.1") AndAlso Replies.Count = 1))
                 Once.Send(Old, Old.Length, "127.0.0.1", 11000)
@@ -179,7 +179,22 @@ Public Class DisplayTests
         Try
             Dim Mark As Integer = Received().Length
             Dim OnDoubleClick = GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            For Each Device As String In {"10.11.0.2", "10.11.0.3", "10.11.0.4"}
+            ' The race display's editor shows the display type it answered with; another is applied.
+            Dim Shown As String = Nothing
+            Window.Displays.FocusedItem = Window.Displays.Items("10.11.0.2")
+            Using Editor As New Timer With {.Interval = 100}
+                AddHandler Editor.Tick, Sub()
+                                            Dim Open As FenteTia.DisplayEditor = Application.OpenForms.OfType(Of FenteTia.DisplayEditor)().FirstOrDefault(Function(f) f.Visible)
+                                            If Open Is Nothing OrElse Shown IsNot Nothing Then Return
+                                            Shown = Open.DisplayType.Text
+                                            Open.DisplayType.SelectedIndex = Open.DisplayType.FindString("Race Time")
+                                            Open.ApplyBTN.PerformClick()
+                                        End Sub
+                Editor.Start()
+                OnDoubleClick.Invoke(Window.Displays, {EventArgs.Empty})
+            End Using
+            Assert.Equal("Laps", Shown)
+            For Each Device As String In {"10.11.0.3", "10.11.0.4"}
                 Window.Displays.FocusedItem = Window.Displays.Items(Device)
                 Using Answerer As Timer = Answer("Reset", "Apply")
                     OnDoubleClick.Invoke(Window.Displays, {EventArgs.Empty})
@@ -191,6 +206,8 @@ Public Class DisplayTests
             Assert.True(Gets(Mark, "10.11.0.3 TowerDisplay got: *@#,10,11,0,3,0,4,163,10,0,3,0,1,#@*"))
             Assert.True(Gets(Mark, "10.11.0.4 LightControl got: *@#,10,11,0,4,0,4,163,10,0,4,"))
             Assert.Matches(",-,-,-,(\d+,){24}#@\*", Received().Substring(Mark))
+            Window.PingToolStripMenuItem.PerformClick()
+            Assert.True(WaitFor(Function() Window.Displays.Items("10.11.0.2").SubItems(1).Text = "Race Time"))
         Finally
             Window.Close()
         End Try

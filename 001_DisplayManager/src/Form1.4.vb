@@ -8,10 +8,12 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' A device's answer to Ping starts with this, its fields split by "|": type, version, battery %,
-    ''' capabilities, timeouts, bright, MAC, battery type (0-3), swap, Aux 1-4 and extras. The race-data
-    ''' frame the output thread sends starts with RaceDataHeader: laps, three fields, flag and the
-    ''' tower positions, or "Blank". Both are described once more at the top of stubs/devices/devices.py.
+    ''' A device's answer to Ping starts with this, its fields split by "|": type (TowerDisplay,
+    ''' LightControl, ManualController, or a race display's display type from SoftwareList), version,
+    ''' battery %, capabilities, timeouts, bright, MAC, battery type (0-3), swap, Aux 1-4 and extras.
+    ''' The race-data frame the output thread sends starts with RaceDataHeader: laps, three fields,
+    ''' flag and the tower positions, or "Blank". Both are described once more at the top of
+    ''' stubs/devices/devices.py.
     ''' </summary>
     Private Const DeviceAnswerHeader As String = "$Device"
     Private Const RaceDataHeader As String = "$RaceData"

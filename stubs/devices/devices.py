@@ -8,6 +8,8 @@ The wire formats, defined once here and in Form1.4.vb (001_DisplayManager):
 - Ping answer, from the device to the pinging host on UDP 11000, fields split by "|":
   $Device|type|version|battery %|capabilities|timeouts|bright|MAC (six hex parts split by ",")|
   battery type (0-3)|swap (Yes/No)|aux1|aux2|aux3|aux4|extras (20 light patterns split by ",")
+  where type is TowerDisplay, LightControl or ManualController, and a race display's current display
+  type (one of SoftwareList.GetDisplayTypes() in 003_FenteTia, "Laps" at start).
 - Race-data frame, from Display Manager to the broadcast address on UDP 11000:
   $RaceData|laps|field1|field2|field3|flag|positions (car numbers in order, split by ",")
   and "$RaceData|Blank" while the displays are blanked.
@@ -23,6 +25,11 @@ import sys
 
 PORT, TOWER_PORT = 11000, 11011
 DEFAULT_EXTRAS = ",".join(["1"] * 20)
+DISPLAY_TYPES = ["Laps", "Time 2 Go", "Time of Day", "Race Time", "First Position Race", "First Position Qual",
+                 "First Fast Time", "First Last Time", "Second Position Race", "Second Position Qual",
+                 "Second Fast Time", "Second Last Time", "Third Position Race", "Third Position Qual",
+                 "Third Fast Time", "Third Last Time", "Forth Position Race", "Forth Position Qual",
+                 "Forth Fast Time", "Forth Last Time"]
 
 
 class Device:
@@ -35,7 +42,10 @@ class Device:
         self.sock.bind((ip, PORT))
 
     def answer(self):
-        return "|".join(["$Device", self.kind, self.version, str(self.battery), self.caps, str(self.timeouts),
+        kind = self.kind
+        if kind == "RaceDisplay":
+            kind = DISPLAY_TYPES[self.mode] if 0 <= self.mode < len(DISPLAY_TYPES) else ""
+        return "|".join(["$Device", kind, self.version, str(self.battery), self.caps, str(self.timeouts),
                          self.bright, ",".join("%02X" % b for b in self.mac), str(self.battery_type), self.swap]
                         + [str(a) for a in self.aux] + [self.extras])
 
