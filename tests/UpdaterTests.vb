@@ -224,6 +224,36 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
+    Public Sub ASingleVersionSentWithoutItsLengthIsListedAndInstalled()
+        PublishVersions("Version 1.1.0.0 #" & vbLf & "Good." & vbLf)
+        PublishZip("1.1.0.0")
+        Dim ini As New INI(Path.Combine(_StartDir, "update.ini"))
+        ini.WriteString("Updates", "BaseWebAddress", ini.GetString("Updates", "BaseWebAddress", "") & "unsized/")
+        Using u As Updater = StartUpdater()
+            Assert.Equal("Latest Version: 1.1.0.0", u.LatestLB.Text)
+            Assert.Equal({"1.1.0.0"}, u.VersionCB.Items.Cast(Of String)())
+            u.InstallBTN.PerformClick()
+            Assert.Equal("Completed", u.NewerLB.Text)
+            Assert.Equal("1.1.0.0", AppVersion())
+            Assert.Empty(_Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnInstallThatFailsAfterStoppingTheProgramSaysItIsPartlyInstalled()
+        PublishVersions("Version 1.1.0.0 #" & vbLf & "Good." & vbLf)
+        ' The archive's second entry can't be written where the app folder has a folder of that name.
+        PublishZip("1.1.0.0", "data")
+        Directory.CreateDirectory(Path.Combine(_AppDir, "data"))
+        Using u As Updater = StartUpdater()
+            u.InstallBTN.PerformClick()
+            Assert.Equal("1.1.0.0", AppVersion())
+            Assert.Equal("Update Failed (partly installed, please install again)", u.NewerLB.Text)
+            Assert.Equal({"Update Failed"}, _Messages)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NotificationsAndUseBetaAreReadBackAtTheNextStart()
         PublishVersions("")
         ' The settings folder, as the installer leaves it.

@@ -101,7 +101,7 @@ Public Class Updater
 
             If DownloadVersionList(_baseWebAddress & _ProcessToKill & "/" & _versionName) Then
                 VersionCB.Items.Clear()
-                If versionList.Count > 1 Then
+                If versionList.Count > 0 Then
                     LatestLB.Text = "Latest Version: " & versionList(0)
                     NewerLB.Text = isVerNewer(_CurrentVersion, versionList(0))
                     For Each a As String In versionList
@@ -156,6 +156,7 @@ Public Class Updater
                     End If
                 End If
             Catch ex As Exception
+                Return "Error with Version Numbers"
             End Try
             Return "Version is above the latest available"
         End If
@@ -226,6 +227,7 @@ Public Class Updater
     End Sub
 
     Private Sub InstallBTN_Click(sender As Object, e As EventArgs) Handles InstallBTN.Click
+        Dim processKilled As Boolean = False
         Try
             UpdatingPB.Image.Dispose()
             UpdatingPB.Image = My.Resources.Updating
@@ -246,6 +248,7 @@ Public Class Updater
                 Next
 
                 KillProcess(_ProcessToKill)
+                processKilled = True
 
                 For Each cEntry As ZipEntry In zfile
                     If My.Computer.FileSystem.FileExists(_appdirectory & "\" & cEntry.FileName) Then
@@ -264,16 +267,17 @@ Public Class Updater
                 Exit Sub
             End If
         Catch ex As Exception
+            If processKilled Then MsgBox("The update stopped after " & _ProcessToKill & " was closed, so it may be only partly installed. Please install it again." & vbCrLf & vbCrLf & ex.Message, vbCritical, "Update Failed")
         End Try
         UpdatingPB.Image.Dispose()
         UpdatingPB.Image = My.Resources.UpdatingSolid
         UpdatingPB.Update()
-        NewerLB.Text = "Update Failed (no changes have been made)"
+        NewerLB.Text = If(processKilled, "Update Failed (partly installed, please install again)", "Update Failed (no changes have been made)")
         NewerLB.Refresh()
     End Sub
 
     Private Sub _Downloader_AmountDownloadedChanged(ByVal iNewProgress As Long) Handles Me.AmountDownloadedChanged
-        DownloadPB.Value = Convert.ToInt32(iNewProgress)
+        DownloadPB.Value = Convert.ToInt32(Math.Max(iNewProgress, 0))
         UpdatingPB.Refresh()
     End Sub
 
@@ -294,6 +298,7 @@ Public Class Updater
 
     Private Function DownloadFileWithProgress(ByVal URL As String, ByVal Location As String) As Boolean
         Dim oFileStream As System.IO.FileStream = New System.IO.FileStream(Location, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+        Dim oWebResponse As WebResponse = Nothing
         Try
 
             'Set the name if the file we are downloading
@@ -306,7 +311,7 @@ Public Class Updater
             Dim iTotalBytesDownloaded As Integer
 
             'Create a new WebRequest object to grab the file from the internet
-            Dim oWebResponse As WebResponse = WebRequest.Create(URL).GetResponse
+            oWebResponse = WebRequest.Create(URL).GetResponse
 
             'Grab the file size
             RaiseEvent FileDownloadSizeObtained(oWebResponse.ContentLength)
@@ -338,6 +343,7 @@ Public Class Updater
                 oFileStream.Close()
                 oFileStream = Nothing
             End If
+            If oWebResponse IsNot Nothing Then oWebResponse.Close()
             RaiseEvent FileDownloadFailed(ex)
             Return False
         End Try
@@ -370,7 +376,7 @@ Public Class Updater
     Dim filesize As Long
     Private Sub _Downloader_FileDownloadSizeObtained(ByVal iFileSize As Long) Handles Me.FileDownloadSizeObtained
         DownloadPB.Value = 0
-        DownloadPB.Maximum = Convert.ToInt32(iFileSize)
+        DownloadPB.Maximum = Convert.ToInt32(Math.Max(iFileSize, 0))
         filesize = Convert.ToInt32(iFileSize)
     End Sub
 
