@@ -214,6 +214,35 @@ Public Class DisplayTests
     End Sub
 
     <Fact>
+    Public Sub TheTowersMenuRemovesItAndResetsIt()
+        Dim Window As Form1 = OpenWindow()
+        Try
+            ' Right-clicks the tower and clicks Item on the menu that opens, found among mono's tool strips.
+            Dim Choose = Sub(Item As String)
+                             Window.Displays.FocusedItem = Window.Displays.Items("10.11.0.3")
+                             GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Window.Displays, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+                             Dim Strips As List(Of WeakReference) = GetType(ToolStripManager).GetField("toolstrips", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+                             Strips.Select(Function(w) w.Target).OfType(Of ContextMenuStrip)().Last(Function(m) m.Visible).Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = Item).PerformClick()
+                         End Sub
+            Dim Mark As Integer = Received().Length
+            Choose("Remove Tower from List")
+            Assert.False(Window.Displays.Items.ContainsKey("10.11.0.3"))
+            Window.PingBTN.PerformClick()
+            Assert.True(WaitFor(Function() Window.Displays.Items.ContainsKey("10.11.0.3")))
+            ' As with a licence that has the tower editor.
+            Window.MyFunctionsEnabled(6) = True
+            Using Answerer As Timer = Answer("Yes")
+                Choose("Reset Tower IP and MAC")
+            End Using
+            Assert.True(Gets(Mark, "10.11.0.3 TowerDisplay got: Reset"))
+            Assert.False(Window.Displays.Items.ContainsKey("10.11.0.3"))
+            Assert.DoesNotContain("10.11.0.3 TowerDisplay got: Test", Received().Substring(Mark))
+        Finally
+            Window.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheChosenSourceReachesTheDisplays()
         Dim Window As Form1 = OpenWindow()
         Try

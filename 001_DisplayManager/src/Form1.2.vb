@@ -245,7 +245,7 @@ Partial Public Class Form1
     ''' as a heading. Each item's Tag is the case number read by its handler, so Tags must stay in
     ''' step with the Select Case in DisplaysMenuChoice, LightControlMenuChoice or
     ''' ManualControllerMenuChoice. The same number means a different action for each device type,
-    ''' e.g. 3 is Remove for a tower but Send Test Message for a manual controller.
+    ''' e.g. 3 is Remove for a light control but Send Test Message for a manual controller.
     ''' </summary>
     Private Sub PictureBox1_MouseUp(sender As Object, e As MouseEventArgs) Handles Displays.MouseUp
         If e.Button = MouseButtons.Right Then
@@ -266,13 +266,13 @@ Partial Public Class Form1
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
-                    TemItem.Tag = 3
+                    TemItem.Tag = 4
                     AddHandler TemItem.Click, AddressOf ManualControllerMenuChoice
                     TemItem = cmnuTest.Items.Add("Reset Tower IP and MAC")
                     If DisplayThreadRun = False Or MyFunctionsEnabled(6) = False Then
                         TemItem.Enabled = False
                     End If
-                    TemItem.Tag = 4
+                    TemItem.Tag = 5
                     AddHandler TemItem.Click, AddressOf ManualControllerMenuChoice
                 ElseIf Displays.Items(Displays.FocusedItem.Index).SubItems.Item(1).Text = "LightControl" Then
                     cmnuTest.Items.Add(Displays.Items(Displays.FocusedItem.Index).Text).Enabled = False
