@@ -345,6 +345,9 @@ Public Class MainWindowMenuTests
         Using Window As New SelectNetwork
             Window.Show()
             Assert.Contains("lo", Window.ListView1.Items.Cast(Of ListViewItem)().Select(Function(Row) Row.Text))
+            ' Loopback's IPv4 address and mask under their headers.
+            Dim Lo As ListViewItem = Window.ListView1.Items.Cast(Of ListViewItem)().First(Function(Row) Row.Text = "lo")
+            Assert.Equal({"127.0.0.1", "255.0.0.0"}, {Lo.SubItems(2).Text, Lo.SubItems(3).Text})
         End Using
     End Sub
 
@@ -354,6 +357,9 @@ Public Class MainWindowMenuTests
             Window.Show()
             ' No valid key is stored here, so the holder reads Invalid.
             Assert.Equal("Registered to: Invalid", Window.RegToL.Text)
+            ' Not network deployed: the running program's (here the runner's) major version and its minor in two digits.
+            Dim Version As Version = Assembly.GetEntryAssembly().GetName().Version
+            Assert.Equal("Version: " & Version.Major & "." & Version.Minor.ToString("00"), Window.Version.Text)
         End Using
     End Sub
 End Class

@@ -47,17 +47,19 @@ Public Class SelectNetwork
             Next j
             ' The interface row was just appended, so it sits at index Count - 1.
             Dim i As Integer = ListView1.Items.Count
-            ' Reading past the end of an address collection throws. The catch keeps the cells
-            ' already added, leaves the rest of the row empty, and moves on to the next interface.
+            ' The first IPv4 address with its mask, the first other IPv6 address and the first
+            ' link-local one; a kind the interface lacks leaves its cell empty. On a failure the
+            ' catch keeps the cells already added and moves on to the next interface.
             Try
                 With Me.ListView1.Items(i - 1).SubItems
                     .Add(mac)
-                    .Add(properties.MulticastAddresses(0).Address.ToString)
-                    .Add(properties.AnycastAddresses(0).Address.ToString)
-                    .Add(properties.AnycastAddresses(1).Address.ToString)
-                    .Add(properties.UnicastAddresses(2).IPv4Mask.ToString)
-                    .Add(properties.UnicastAddresses(0).Address.ToString)
-                    .Add(properties.UnicastAddresses(1).Address.ToString)
+                    Dim v4 As UnicastIPAddressInformation = properties.UnicastAddresses.FirstOrDefault(Function(u) u.Address.AddressFamily = Net.Sockets.AddressFamily.InterNetwork)
+                    Dim v6 As UnicastIPAddressInformation = properties.UnicastAddresses.FirstOrDefault(Function(u) u.Address.AddressFamily = Net.Sockets.AddressFamily.InterNetworkV6 AndAlso Not u.Address.IsIPv6LinkLocal)
+                    Dim linkLocal As UnicastIPAddressInformation = properties.UnicastAddresses.FirstOrDefault(Function(u) u.Address.IsIPv6LinkLocal)
+                    .Add(If(v4 Is Nothing, "", v4.Address.ToString))
+                    .Add(If(v4 Is Nothing, "", v4.IPv4Mask.ToString))
+                    .Add(If(v6 Is Nothing, "", v6.Address.ToString))
+                    .Add(If(linkLocal Is Nothing, "", linkLocal.Address.ToString))
                 End With
             Catch ex As Exception
             End Try

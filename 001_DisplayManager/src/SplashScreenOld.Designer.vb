@@ -117,7 +117,7 @@ Partial Class SplashScreenOld
         Me.Version.Name = "Version"
         Me.Version.Size = New System.Drawing.Size(281, 20)
         Me.Version.TabIndex = 1
-        Me.Version.Text = "Version: {0}.{1:2}"
+        Me.Version.Text = "Version: {0}.{1:00}"
         '
         'ApplicationTitle
         '

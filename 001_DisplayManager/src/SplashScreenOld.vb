@@ -34,7 +34,7 @@ Partial Public NotInheritable Class SplashScreenOld
             SerialL.Text &= KeyCode
         End If
 
-        ' This must follow the deployment check: a deployed version string has no {0}/{1:2}
+        ' This must follow the deployment check: a deployed version string has no {0}/{1:00}
         ' placeholders, so formatting leaves it unchanged.
         Version.Text = System.String.Format(Version.Text, My.Application.Info.Version.Major,
                                             My.Application.Info.Version.Minor)
