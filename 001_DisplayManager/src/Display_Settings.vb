@@ -47,15 +47,16 @@ Public Class Display_Settings
         My.Settings.BatteryType3 = BatteryType3.Text
         My.Settings.BatteryType4 = BatteryType4.Text
 
-        ' A failed parse writes 0 back, so an empty or non-numeric box saves 0.
-        Integer.TryParse(BatteryHighPercentage.Text, My.Settings.BatteryHigh)
-        Integer.TryParse(BatteryLowPercentage.Text, My.Settings.BatteryLow)
+        ' An empty or non-numeric box keeps the setting it had.
+        Dim Parsed As Integer
+        If Integer.TryParse(BatteryHighPercentage.Text, Parsed) Then My.Settings.BatteryHigh = Parsed
+        If Integer.TryParse(BatteryLowPercentage.Text, Parsed) Then My.Settings.BatteryLow = Parsed
 
-        Integer.TryParse(SetBTN1.Text, My.Settings.Set1BTNCount)
-        Integer.TryParse(SetBTN2.Text, My.Settings.Set2BTNCount)
-        Integer.TryParse(SetBTN3.Text, My.Settings.Set3BTNCount)
+        If Integer.TryParse(SetBTN1.Text, Parsed) Then My.Settings.Set1BTNCount = Parsed
+        If Integer.TryParse(SetBTN2.Text, Parsed) Then My.Settings.Set2BTNCount = Parsed
+        If Integer.TryParse(SetBTN3.Text, Parsed) Then My.Settings.Set3BTNCount = Parsed
 
-        Integer.TryParse(MaxPositions.Text, My.Settings.Racers)
+        If Integer.TryParse(MaxPositions.Text, Parsed) Then My.Settings.Racers = Parsed
 
         ' Set only on this path, not when the form is closed another way.
         returnstring = 1

@@ -29,13 +29,13 @@ Partial Public Class Form1
                 ProcessRecords.LoadTrackRecordName(1, EsplitData(3))
             End If
         ElseIf EsplitData(1) = "TRACKLENGTH" Then
-            If StringIn = 0 And PrimaryTrackLength.Text + " Km" <> EsplitData(3) Then
+            If StringIn = 0 And PrimaryTrackLength.Text <> EsplitData(3) + " Km" Then
                 UpdateText(PrimaryTrackLength, EsplitData(3) + " Km")
                 ' Convert.ToDecimal parses with the current culture and throws FormatException on
                 ' non-numeric text, after the label has already been updated.
                 PrimaryLength = Convert.ToDecimal(EsplitData(3))
                 ProcessRecords.LoadTrackRecordLength(0, PrimaryLength)
-            ElseIf StringIn = 1 And SecondaryTrackLength.Text + " Km" <> EsplitData(3) Then
+            ElseIf StringIn = 1 And SecondaryTrackLength.Text <> EsplitData(3) + " Km" Then
                 UpdateText(SecondaryTrackLength, EsplitData(3) + " Km")
                 SecondaryLength = Convert.ToDecimal(EsplitData(3))
                 ProcessRecords.LoadTrackRecordLength(1, SecondaryLength)
