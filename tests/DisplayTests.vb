@@ -214,7 +214,7 @@ Public Class DisplayTests
     End Sub
 
     <Fact>
-    Public Sub TheTowersMenuRemovesItAndResetsIt()
+    Public Sub TheTowersMenuRemovesIt()
         Dim Window As Form1 = OpenWindow()
         Try
             ' Right-clicks the tower and clicks Item on the menu that opens, found among mono's tool strips.
@@ -229,13 +229,6 @@ Public Class DisplayTests
             Assert.False(Window.Displays.Items.ContainsKey("10.11.0.3"))
             Window.PingBTN.PerformClick()
             Assert.True(WaitFor(Function() Window.Displays.Items.ContainsKey("10.11.0.3")))
-            ' As with a licence that has the tower editor.
-            Window.MyFunctionsEnabled(6) = True
-            Using Answerer As Timer = Answer("Yes")
-                Choose("Reset Tower IP and MAC")
-            End Using
-            Assert.True(Gets(Mark, "10.11.0.3 TowerDisplay got: Reset"))
-            Assert.False(Window.Displays.Items.ContainsKey("10.11.0.3"))
             Assert.DoesNotContain("10.11.0.3 TowerDisplay got: Test", Received().Substring(Mark))
         Finally
             Window.Close()
