@@ -29,6 +29,18 @@ Public Class LibraryUtilityTests
         Assert.True(OTSNetwork.Network_IsThisMe(mine.ToString()))
         Assert.False(OTSNetwork.Network_IsThisMe("192.0.2.1"))
         Assert.False(OTSNetwork.Network_IsThisMe("not an address"))
+        ' A fifteen-character IPv4 address on a second interface of the test run's own network
+        ' namespace (beside the devices' dm0), which mono lists after dm0's address.
+        Assert.Contains(NetworkInformation.NetworkInterface.GetAllNetworkInterfaces(), Function(n) n.Name = "dm0")
+        Dim ip As Action(Of String) = Sub(args) Process.Start("ip", args).WaitForExit()
+        ip("link add ots0 type veth peer name ots1")
+        Try
+            ip("addr add 127.100.100.100/32 dev ots0")
+            ip("link set ots0 up")
+            Assert.Equal(IPAddress.Parse("127.100.100.100"), OTSNetwork.Network_MyIPv4())
+        Finally
+            ip("link del ots0")
+        End Try
     End Sub
 
     <Fact>
@@ -39,6 +51,8 @@ Public Class LibraryUtilityTests
             Dim client As New TcpClient()
             client.Connect(IPAddress.Loopback, CType(listener.LocalEndpoint, IPEndPoint).Port)
             Using peer As TcpClient = listener.AcceptTcpClient()
+                Dim idle As Threading.Tasks.Task(Of Boolean) = Threading.Tasks.Task.Run(Function() OTSNetwork.IsConnected(client))
+                Assert.True(idle.Wait(2000) AndAlso idle.Result)
                 peer.GetStream().WriteByte(1)
                 Assert.True(OTSNetwork.IsConnected(client))
                 client.GetStream().ReadByte()

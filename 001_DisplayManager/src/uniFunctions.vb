@@ -40,7 +40,7 @@ Module uniFunctions
     ''' <summary>
     ''' Any address containing "192.168.10." is returned at once. Otherwise the last other address
     ''' is returned, and "169.254." addresses are used only when nothing else is found. With no
-    ''' match the result is Nothing. Only address strings under 15 characters are considered.
+    ''' match the result is Nothing. Only IPv4 addresses are considered.
     ''' </summary>
     Public Function MyIPv4() As IPAddress
 
@@ -51,7 +51,7 @@ Module uniFunctions
 
         For Each ip In MyIPn
 
-            If ip.ToString.Length < 15 Then
+            If ip.AddressFamily = Sockets.AddressFamily.InterNetwork Then
 
                 Select Case True
 

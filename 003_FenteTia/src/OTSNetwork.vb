@@ -28,7 +28,7 @@ Public Module OTSNetwork
             Dim Default1 As Net.IPAddress = Nothing
 
             For Each ip In addresses
-                If ip.ToString.Length < 15 Then ' Not a IPv6 or IPv4 based
+                If ip.AddressFamily = Net.Sockets.AddressFamily.InterNetwork Then ' IPv4 only
                     ' A 192.168.10.x address wins at once, whatever order the addresses come in.
                     If ip.ToString.Contains("192.168.10.") Then Return ip
                     ' Link-local 169.254.x addresses are kept only as a last resort. Among the
@@ -52,9 +52,9 @@ Public Module OTSNetwork
     ''' </summary>
     Public Function IsConnected(ByRef client As Net.Sockets.TcpClient) As Boolean
         Try
-            ' Poll with -1 waits without a time limit until the socket is readable. Readable with
-            ' no data available means the peer closed, which falls through to the default False.
-            If Not client.Client.Poll(-1, Net.Sockets.SelectMode.SelectRead) OrElse client.Available <> 0 Then
+            ' Poll with 0 returns at once whether the socket is readable. Readable with no data
+            ' available means the peer closed, which falls through to the default False.
+            If Not client.Client.Poll(0, Net.Sockets.SelectMode.SelectRead) OrElse client.Available <> 0 Then
                 Return True
             End If
         Catch ex As Exception
