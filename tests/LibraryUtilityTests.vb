@@ -125,12 +125,16 @@ Public Class LibraryUtilityTests
     Public Sub ResizerScalesControlsWithTheirParent()
         Using panel As New Panel() With {.Size = New Drawing.Size(200, 100)}
             Dim button As New Button() With {.Name = "go", .Left = 20, .Top = 10, .Width = 50, .Height = 20}
-            panel.Controls.Add(button)
+            Dim unnamed1 As New Button() With {.Left = 100, .Top = 50, .Width = 40, .Height = 20}
+            Dim unnamed2 As New Button() With {.Left = 150, .Top = 60, .Width = 30, .Height = 10}
+            panel.Controls.AddRange({button, unnamed1, unnamed2})
             Dim resizer As New CommonUses.Resizer()
             resizer.FindAllControls(panel)
             panel.Size = New Drawing.Size(400, 200)
             resizer.ResizeAllControls(panel)
             Assert.Equal(New Drawing.Rectangle(40, 20, 100, 40), button.Bounds)
+            Assert.Equal(New Drawing.Rectangle(200, 100, 80, 40), unnamed1.Bounds)
+            Assert.Equal(New Drawing.Rectangle(300, 120, 60, 20), unnamed2.Bounds)
             Assert.Equal(button.Font.Size, Control.DefaultFont.Size * 2, 1)
         End Using
     End Sub

@@ -8,7 +8,10 @@ Public Module CommonUses
         Try
             Dim P() = Process.GetProcessesByName(ProcessToKill)
             For Each p1 In P
-                p1.Kill()
+                Try
+                    p1.Kill()
+                Catch ex As Exception
+                End Try
             Next
         Catch ex As Exception
 
@@ -125,7 +128,7 @@ Public Module CommonUses
 
     ' <summary> remembers the relative layout of controls and scales them with their parent </summary>
     Public Class Resizer
-        Private ctrlDict As New Dictionary(Of String, ControlInfo)
+        Private ctrlDict As New Dictionary(Of Control, ControlInfo)
 
         Public Sub FindAllControls(ByVal thisCtrl As Control)
             For Each ctl As Control In thisCtrl.Controls
@@ -144,7 +147,7 @@ Public Module CommonUses
                         c.originalFontSize = ctl.Font.Size
                         c.originalHeight = ctl.Height
                         c.originalWidth = ctl.Width
-                        ctrlDict.Add(c.name, c)
+                        ctrlDict.Add(ctl, c)
                     End If
                 Catch ex As Exception
                 End Try
@@ -167,7 +170,7 @@ Public Module CommonUses
 
                         Dim c As New ControlInfo
                         Try
-                            If ctrlDict.TryGetValue(ctl.Name, c) Then
+                            If ctrlDict.TryGetValue(ctl, c) Then
                                 ctl.Width = CInt(Int(parentWidth * c.widthPercent))
                                 ctl.Height = CInt(Int(parentHeight * c.heightPercent))
                                 ctl.Top = CInt(Int(parentHeight * c.topOffsetPercent))
