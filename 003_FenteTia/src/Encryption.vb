@@ -191,10 +191,10 @@ Public Class ObjectFilePlug
             If My.Computer.FileSystem.FileExists(_Path) Then
                 My.Computer.FileSystem.DeleteFile(_Path)
             End If
-            Dim fs As IO.Stream = New FileStream(_Path, FileMode.Create)
-            Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-            bf.Serialize(fs, ObjToSave)
-            fs.Close()
+            Using fs As IO.Stream = New FileStream(_Path, FileMode.Create)
+                Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                bf.Serialize(fs, ObjToSave)
+            End Using
         Catch ex As Exception
             SendErrorMessage(ex.Message)
             Return False
@@ -209,15 +209,18 @@ Public Class ObjectFilePlug
         Dim Obj As Object = NoObject
 
         If My.Computer.FileSystem.FileExists(_Path) Then
-            Dim fs As IO.Stream = New FileStream(_Path, FileMode.Open)
+            Dim fs As IO.Stream = Nothing
             Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
             Try
+                fs = New FileStream(_Path, FileMode.Open)
                 Obj = bf.Deserialize(fs)
             Catch ex As Exception
                 SendErrorMessage(ex.Message)
             Finally
-                fs.Flush()
-                fs.Close()
+                If fs IsNot Nothing Then
+                    fs.Flush()
+                    fs.Close()
+                End If
             End Try
         End If
         If Obj IsNot NoObject Then
