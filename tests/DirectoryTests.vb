@@ -6,8 +6,8 @@ Imports FenteTia
 ''' <summary>
 ''' Drives ADPlug and ADConverters through mono's System.DirectoryServices against the directory
 ''' stand-in (stubs/ldap/start-slapd.sh), a fresh slapd on 127.0.0.1 for each test. The seeded
-''' tree: cn=admin (an Administrators member) and cn=jane (a Racers member) under cn=Users, and
-''' ou=Staff.
+''' tree: cn=admin (an Administrators member), cn=boss (a Domain Admins member) and cn=jane (a
+''' Racers member) under cn=Users, and ou=Staff.
 ''' </summary>
 Public Class DirectoryTests
     Implements IDisposable
@@ -54,6 +54,7 @@ Public Class DirectoryTests
     <Fact>
     Public Sub LoginNeedsTheRightPassword()
         Assert.True(New ADPlug(Admin, "secret", Server)._DeetsSet)
+        Assert.True(New ADPlug("cn=boss,cn=Users,dc=fente,dc=test", "secret", Server)._DeetsSet)
         Dim ex As Exception = Assert.Throws(Of Exception)(Function() New ADPlug(Admin, "wrong", Server))
         Assert.Equal("Credentials are incorrect.", ex.Message)
     End Sub
@@ -85,6 +86,9 @@ Public Class DirectoryTests
         Dim ad As New ADPlug(Admin, "secret", Server)
         Assert.True(ad.MoveUser("jane", "LDAP://127.0.0.1:3389/ou=Staff,dc=fente,dc=test"))
         Assert.Equal("ldap://127.0.0.1:3389/cn=jane,ou=Staff,dc=fente,dc=test", ad.GetUserAsDE("jane").Path)
+        ' A unit given relative to the root.
+        Assert.True(ad.MoveUser("jane", "cn=Users"))
+        Assert.Equal("ldap://127.0.0.1:3389/cn=jane,cn=Users,dc=fente,dc=test", ad.GetUserAsDE("jane").Path)
     End Sub
 
     <Fact>
@@ -92,6 +96,28 @@ Public Class DirectoryTests
         Dim ad As New ADPlug(Admin, "secret", Server)
         Assert.True(ad.RemoveUserFromGroup("jane", "Racers"))
         Assert.False(ad.IsUserInGroup("jane", "Racers"))
+    End Sub
+
+    <Fact>
+    Public Sub AGroupIsFoundByItsDistinguishedName()
+        Dim ad As New ADPlug(Admin, "secret", Server)
+        ' jane is a Racer already, so the group is found and nothing is added.
+        Assert.True(ad.AddUserToGroup("jane", "CN=Racers,CN=Users,DC=fente,DC=test"))
+        Assert.True(ad.RemoveUserFromGroup("jane", "CN=Racers,CN=Users,DC=fente,DC=test"))
+        Assert.False(ad.IsUserInGroup("jane", "Racers"))
+    End Sub
+
+    <Fact>
+    Public Sub ATakenNameIsNotCreatedNorMoved()
+        Dim ad As New ADPlug(Admin, "secret", Server)
+        ' The creation fails, so the account that has the name stays where it is.
+        Assert.False(ad.CreateOTSAdUser("jane", "pw", "Jane", "Roe", "", "", "", ""))
+        Assert.Equal("ldap://127.0.0.1:3389/cn=jane,cn=Users,dc=fente,dc=test", ad.GetUserAsDE("jane").Path)
+    End Sub
+
+    <Fact>
+    Public Sub AFailedSearchGivesAnEmptyList()
+        Assert.Empty(New ADPlug(Admin, "secret", Server).GetRawResultsAsListOfDE("Staff", "Doe (Jr)", 2))
     End Sub
 
     <Fact>

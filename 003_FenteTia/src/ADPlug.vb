@@ -65,8 +65,9 @@ Public Class ADPlug
             ElseIf orgUnitExt.StartsWith("LDAP://", StringComparison.OrdinalIgnoreCase) Then
                 Identifier = orgUnitExt
             ElseIf Not orgUnitExt.StartsWith("/") Then
-                'relative path
-                Identifier = "LDAP://" & _Server & "," & orgUnitExt
+                'relative path, put in front of the server's base
+                Dim slash As Integer = _Server.IndexOf("/")
+                Identifier = "LDAP://" & If(slash < 0, _Server & "/" & orgUnitExt, _Server.Insert(slash + 1, orgUnitExt & ","))
             Else
                 Identifier = "LDAP://" & _Server & orgUnitExt
             End If
@@ -75,7 +76,7 @@ Public Class ADPlug
         End If
     End Function
     Public Function IsUserAdmin(Username As String) As Boolean
-        Return IsUserInGroup(Username, "Administrators")
+        Return IsUserInGroup(Username, "Domain Admins") OrElse IsUserInGroup(Username, "Administrators")
     End Function
 
     Public Function IsUserInGroup(Username As String, Group As String) As Boolean
@@ -220,6 +221,7 @@ Public Class ADPlug
     Public Function GetRawResultsAsListOfDE(orgUnit As String, User As String, Mode As Integer) As List(Of DirectoryEntry)
         Dim r As SearchResultCollection = GetRawResults(orgUnit, User, Mode)
         Dim list As New List(Of DirectoryEntry)
+        If r Is Nothing Then Return list
         For Each rr As SearchResult In r
             list.Add(rr.GetDirectoryEntry)
         Next
@@ -379,7 +381,7 @@ Public Class ADPlug
     ''' Moves an account to an organizational unit
     ''' </summary>
     ''' <param name="Username">The account's distinguished name</param>
-    ''' <param name="NewOU">The new organizational unit--a relative path from the root of the domain; OU=SomeOU/OU=SomeOtherOU</param>
+    ''' <param name="NewOU">The new organizational unit--a relative path from the root of the domain; OU=SomeOU,OU=SomeOtherOU</param>
     ''' <remarks></remarks>
     Public Function MoveUser(Username As String, NewOU As String) As Boolean
         If Not _DeetsSet Then
@@ -481,6 +483,7 @@ Public Class ADPlug
                                 For Each c In criteria
                                     If GetDirectoryEntry(result.Path).Name.Contains(c) Then
                                         list.Add(GetDirectoryEntry(result.Path))
+                                        Exit For
                                     End If
                                 Next
                             Else
@@ -555,7 +558,7 @@ Public Class ADPlug
             Dim person As DirectoryEntry = GetUserAsDE(Username, False)
 
             Dim grnm As String = GroupName
-            If GroupName.StartsWith("CN=") Then grnm = grnm.Replace("CN=", "")
+            If GroupName.StartsWith("CN=") Then grnm = grnm.Split(","c)(0).Substring(3)
 
             Dim r As SearchResultCollection = New DirectorySearcher(entry) With {
             .Filter = "(&(objectClass=group)(cn=" & EscapeLdapFilterValue(grnm) & "))"
@@ -601,12 +604,14 @@ Public Class ADPlug
         Try
             Dim entry As DirectoryEntry = GetDirectoryEntry()
             Dim person As DirectoryEntry = GetUserAsDE(Username, False)
+            Dim grnm As String = GroupName
+            If GroupName.StartsWith("CN=") Then grnm = grnm.Split(","c)(0).Substring(3)
             Dim Res As SearchResultCollection = New DirectorySearcher(entry) With {
-            .Filter = "(&(objectClass=group)(cn=" & EscapeLdapFilterValue(GroupName) & "))"
+            .Filter = "(&(objectClass=group)(cn=" & EscapeLdapFilterValue(grnm) & "))"
             }.FindAll
             If Res.Count > 0 Then
                 Dim dirobj As DirectoryEntry = GetDirectoryEntry(Res(0).Path)
-                If IsUserInGroup(Username, GroupName) Then
+                If IsUserInGroup(Username, grnm) Then
                     dirobj.Properties("member").Remove(person.Properties("distinguishedName").Value)
                 End If
                 dirobj.CommitChanges()
@@ -638,7 +643,10 @@ Public Class ADPlug
                                   Company As String,
                                   UserGroup As String) As Boolean
         If CreateAdUser(sUserName, sPassword, sFirstName,
-                                  sLastName, Email, Phone, Company, UserGroup) And MoveUser(sUserName, GetOUAsDE("OTS-Software").Path) Then Return True
+                                  sLastName, Email, Phone, Company, UserGroup) Then
+            Dim ou As DirectoryEntry = GetOUAsDE("OTS-Software")
+            If ou IsNot Nothing AndAlso MoveUser(sUserName, ou.Path) Then Return True
+        End If
         Return False
     End Function
     Public Function CreateAdUser(sUserName As String,
@@ -772,6 +780,6 @@ Public Class ADPlug
             End If
         Next
 
-        Return boolList(2)
+        Return boolList(1)
     End Function
 End Class
