@@ -214,6 +214,39 @@ Public Class DisplayTests
     End Sub
 
     <Fact>
+    Public Sub AnEditorStaysOpenToCorrectABadMacPart()
+        Dim Window As Form1 = OpenWindow()
+        Try
+            Dim Mark As Integer = Received().Length
+            Dim OnDoubleClick = GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            For Each Device As String In {"10.11.0.2", "10.11.0.3", "10.11.0.4"}
+                ' Apply with MAC part 3 not hex shows a message; then the part is put back and
+                ' Apply clicked again.
+                Dim Given As String = Nothing, Shown As Modal = Nothing
+                Window.Displays.FocusedItem = Window.Displays.Items(Device)
+                Using Editor As New Timer With {.Interval = 100}
+                    AddHandler Editor.Tick, Sub()
+                                                Dim Open As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                                                If Open Is Nothing Then Return
+                                                Dim Controls As List(Of Control) = AllControls(Open)
+                                                Dim Part As Control = Controls.First(Function(c) c.Name = "MAC3")
+                                                If Given Is Nothing Then Given = Part.Text : Part.Text = "G" : Shown = Modal.WatchNext() Else Part.Text = Given
+                                                Controls.OfType(Of Button).First(Function(b) b.Name = "ApplyBTN").PerformClick()
+                                            End Sub
+                    Editor.Start()
+                    OnDoubleClick.Invoke(Window.Displays, {EventArgs.Empty})
+                End Using
+                Assert.Contains("Part 3 of the Mac address is incorrect.", Shown.Text)
+            Next
+            Assert.True(Gets(Mark, "10.11.0.2 RaceDisplay got: *@#,10,11,0,2,0,4,163,10,0,2,"))
+            Assert.True(Gets(Mark, "10.11.0.3 TowerDisplay got: *@#,10,11,0,3,0,4,163,10,0,3,"))
+            Assert.True(Gets(Mark, "10.11.0.4 LightControl got: *@#,10,11,0,4,0,4,163,10,0,4,"))
+        Finally
+            Window.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheChosenSourceReachesTheDisplays()
         Dim Window As Form1 = OpenWindow()
         Try

@@ -203,8 +203,8 @@ Public Class DisplayEditor
             Try
 
                 ' The packet goes to the address the board had when the dialog opened, not to the
-                ' edited boxes. The new address only travels inside the payload. Send errors are
-                ' only written to the console.
+                ' edited boxes. The new address only travels inside the payload. A send error is
+                ' shown and the dialog stays open.
                 Dim ipADDRESS As IPAddress = IPAddress.Parse(IPAddr)
                 Dim port As Integer = 11000
 
@@ -219,6 +219,9 @@ Public Class DisplayEditor
 
             Catch ex As Exception
                 Console.WriteLine(ex.Message)
+                MessageBox.Show(ex.Message)
+                udpClient.Close()
+                Return
             End Try
 
             Dim strParts() As String = Split(IPAddr, ".")
@@ -232,10 +235,10 @@ Public Class DisplayEditor
                 IPAddr = IPAdd1.Text & "." & IPAdd2.Text & "." & IPAdd3.Text & "." & IPAdd4.Text
             End If
 
+            CloseForm_Click()
         End If
-        ' This runs on every path, including a failed hex check, so the dialog always closes with
-        ' OK even when nothing was sent.
-        CloseForm_Click()
+        ' A failed hex check leaves the dialog open for the part to be corrected.
+        udpClient.Close()
     End Sub
     ''' <summary>
     ''' Because value is ByRef, a null or empty caller variable becomes "0". Non-numeric text
@@ -289,7 +292,7 @@ Public Class DisplayEditor
         If e.KeyCode = Keys.Escape Then
             Me.Close()
         ElseIf e.KeyCode = Keys.Return Then
-            ' Enter applies, which also closes the dialog.
+            ' Enter applies, which also closes the dialog once sent.
             ApplyBTN_Click(Nothing, Nothing)
         End If
     End Sub

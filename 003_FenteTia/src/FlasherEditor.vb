@@ -54,9 +54,8 @@ Public Class FlasherEditor
         While FlasherThreadRun
             Try
                 Me.Invoke(Sub()
-                              ' Green is loaded only when its pulse count is above zero. Otherwise
-                              ' Light, Solid and A to D keep the values from the previous pass.
-                              If ColourFocus = 0 And GreenA.Value > 0 Then
+                              ' The focused colour's lamp and pattern are loaded for this pass.
+                              If ColourFocus = 0 Then
                                   Light = GreenLight
                                   Solid = GreenSolid
                                   A = Convert.ToInt32(GreenA.Value)
@@ -427,6 +426,9 @@ Public Class FlasherEditor
                 Console.WriteLine(Encoding.ASCII.GetString(sendBytes))
             Catch ex As Exception
                 Console.WriteLine(ex.Message)
+                MessageBox.Show(ex.Message)
+                sender2.Close()
+                Return
             End Try
 
             Dim arraya() As String
@@ -438,11 +440,11 @@ Public Class FlasherEditor
             If IPAdd1.Text & "." & IPAdd2.Text & "." & IPAdd3.Text & "." & IPAdd4.Text <> IPAddr Then
                 IPAddr = IPAdd1.Text & "." & IPAdd2.Text & "." & IPAdd3.Text & "." & IPAdd4.Text
             End If
+            AbortProgram = True
+            CloseForm_Click()
         End If
-        ' This runs whether or not the MAC check passed, so a rejected MAC still closes the
-        ' editor.
-        AbortProgram = True
-        CloseForm_Click()
+        ' A rejected MAC leaves the editor open for the part to be corrected.
+        sender2.Close()
     End Sub
 
 

@@ -135,8 +135,8 @@ Public Class ManualControllerEditor
                         & "," & BatteryConfig.SelectedIndex & "," & ResetTimeouts & ",#@*"
 
             ' Message frame: "*@#,", four IP parts, six MAC bytes in decimal, battery index, reset
-            ' flag, ",#@*". For example, MAC part "1A" goes out as 26. Errors are only written to
-            ' the console and the dialog still closes.
+            ' flag, ",#@*". For example, MAC part "1A" goes out as 26. An error is shown and the
+            ' dialog stays open.
             Try
                 'Generate from IP address of Target.
                 Dim HostIP As IPAddress = System.Net.IPAddress.Parse(IPAddr)
@@ -151,6 +151,9 @@ Public Class ManualControllerEditor
                 System.Console.WriteLine(System.Text.Encoding.ASCII.GetString(bytes))
             Catch ex As Exception
                 System.Console.WriteLine(ex.Message)
+                MessageBox.Show(ex.Message)
+                udpClient.Close()
+                Return
             End Try
 
             Dim arrIPAdd() As String = Strings.Split(IPAddr, ".")
@@ -165,11 +168,12 @@ Public Class ManualControllerEditor
 
             End If
 
+            CloseForm_Click()
+
         End If
 
-        ' Runs after a failed MAC check too, so the dialog always closes with OK. In that case
-        ' ReturnString holds the unchanged IPAddr.
-        CloseForm_Click()
+        ' A failed MAC check leaves the dialog open for the part to be corrected.
+        udpClient.Close()
 
     End Sub
 
@@ -349,7 +353,7 @@ Public Class ManualControllerEditor
                 ' previous part.
                 Dim number As Integer = Integer.Parse(sender.text, System.Globalization.NumberStyles.HexNumber)
 
-                If number < 0 Or number > 256 Then
+                If number < 0 Or number > 255 Then
                     HasError = True
                 End If
             End If
