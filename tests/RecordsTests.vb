@@ -318,4 +318,114 @@ Public Class RecordsTests
             Assert.Equal(Expected, File.ReadAllText(ServerFolder & "alice.csv"))
         End Using
     End Sub
+
+    ''' <summary>Closes the message box titled title.</summary>
+    Private Shared Function Dismiss(title As String) As Func(Of Form, Boolean)
+        Return Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Text = title AndAlso Dialog(Of Form)(Sub(b) b.Close())(f)
+    End Function
+
+    ''' <summary>Answers the save dialog with the name set on it beforehand, as Save does.</summary>
+    Private Shared ReadOnly SaveAs As Func(Of Form, Boolean) =
+        Function(f) f.GetType().Name = "DialogForm" AndAlso Dialog(Of Form)(
+            Sub(d)
+                Dim Stack As New Stack(Of Control)({d})
+                While Stack.Count > 0
+                    Dim C As Control = Stack.Pop()
+                    If TypeOf C Is Button AndAlso C.Text.Replace("&", "") = "Save" Then CType(C, Button).PerformClick()
+                    For Each Child As Control In C.Controls
+                        Stack.Push(Child)
+                    Next
+                End While
+            End Sub)(f)
+
+    <Fact>
+    Public Sub NewTimesGoToTheShownTrackAndAreOffOnceItsTimesAreCleared()
+        Using Editor = OpenEditor("Brands.3.9.txt", "0,00:01:02.000,01-01-2020,GT,car 5," & vbLf, "Oulton.4.txt", "0,00:01:30.000,01-01-2020,GT,car 2," & vbLf)
+            Answering(Sub() RightClick(Editor, Editor.TrackList, Editor.filelist.IndexOf("Brands.3.9.txt"), 1), Dialog(Of AddTrackRecord)(
+                Sub(d)
+                    d.TrackNameTB.Text = "Kent"
+                    d.OKBTN.PerformClick()
+                End Sub))
+            Answering(AddressOf Editor.NewFastTimeToolStripMenuItem.PerformClick, Dialog(Of NewFastTime)(
+                Sub(d)
+                    d.ClassTB.Text = "F1"
+                    d.SaveBTN.PerformClick()
+                End Sub))
+            Assert.Equal(2, Lines("Kent.3.9.txt").Length)
+            RightClick(Editor, Editor.TrackList, Editor.filelist.IndexOf("Oulton.4.txt"), 2)
+            Assert.False(Editor.NewFastTimeToolStripMenuItem.Enabled)
+            PickTrack(Editor, 0)
+            Answering(AddressOf Editor.FromServerToolStripMenuItem1.PerformClick, Dialog(Of RecordsFromServer)(Sub(d) d.Close()))
+            Assert.False(Editor.NewTotalTimeToolStripMenuItem.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewFastTimeKeepsOtherClassesTheRecordsPastABlankLineAndWholeComments()
+        Using Editor = OpenEditor("Brands.3.9.txt", "0,00:01:02.000,01-01-2020,GT3,car 5," & vbLf & vbLf & "10,00:20:00.000,01-01-2020,GT3,car 5," & vbLf)
+            PickTrack(Editor, 0)
+            Answering(AddressOf Editor.NewFastTimeToolStripMenuItem.PerformClick, Dialog(Of NewFastTime)(
+                Sub(d)
+                    d.TimeTB.Text = "00:01:05.000"
+                    d.DateTB.Text = "02-02-2021"
+                    d.ClassTB.Text = "GT"
+                    d.CommentTB.Text = "car 7, Smith"
+                    d.SaveBTN.PerformClick()
+                End Sub))
+            Assert.Equal({"0,00:01:02.000,01-01-2020,GT3,car 5,", "0,00:01:05.000,02-02-2021,GT,car 7; Smith,", "10,00:20:00.000,01-01-2020,GT3,car 5,"}, Lines("Brands.3.9.txt"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CsvImportReadsTheFileBeforeDeletingTracksAndLeavesNoOldTimesShown()
+        Dim Csv As String = Folder.TrimEnd(Path.DirectorySeparatorChar) & ".csv"
+        Try
+            Using Editor = OpenEditor("Brands.3.9.txt", "0,00:01:02.000,01-01-2020,GT,car 5," & vbLf & vbLf)
+                PickTrack(Editor, 0)
+                Editor.SaveFileDialog1.FileName = Csv
+                Answering(AddressOf Editor.ToCSVFileToolStripMenuItem.PerformClick, SaveAs)
+                Editor.OpenFileDialog1.FileName = Csv & ".gone"
+                Answering(AddressOf Editor.FromCSVToolStripMenuItem.PerformClick, FileDialog, Yes, Dismiss("File could not be read"))
+                Assert.Equal({"0,00:01:02.000,01-01-2020,GT,car 5,", ""}, Lines("Brands.3.9.txt"))
+                File.AppendAllText(Csv, vbLf)
+                Editor.OpenFileDialog1.FileName = Csv
+                Answering(AddressOf Editor.FromCSVToolStripMenuItem.PerformClick, FileDialog, Yes)
+                Assert.Equal({"0,00:01:02.000,01-01-2020,GT,car 5,"}, Lines("Brands.3.9.txt"))
+                Assert.Empty(Editor.TimeList.Items)
+                Assert.False(Editor.NewFastTimeToolStripMenuItem.Enabled)
+            End Using
+        Finally
+            File.Delete(Csv)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OrbitsImportKeepsTotalTimesAndCommasAndRefusesADottedName()
+        Dim Orbits As String = Folder.TrimEnd(Path.DirectorySeparatorChar) & ".xml"
+        File.WriteAllLines(Orbits, {"<TRACKRECORDS>", "<RECORD CLASS=""GT"" NAME=""Smith, J"" TIME=""00:01:01.500"" DATE=""1577836800000000"" />", "</TRACKRECORDS>"})
+        Try
+            Using Editor = OpenEditor("Brands.3.9.txt", "10,00:20:00.000,01-01-2020,GT,car 5," & vbLf & vbLf)
+                PickTrack(Editor, 0)
+                Editor.OpenFileDialog2.FileName = Orbits
+                Answering(AddressOf Editor.FromOrbitsToolStripMenuItem.PerformClick, FileDialog, Dialog(Of ImportOrbitsRecords)(
+                    Sub(d)
+                        d.ImportExistingName.Items(0).Focused = True
+                        d.AcceptBTN.PerformClick()
+                    End Sub), Yes)
+                Dim Fields = Lines("Brands.3.9.txt").Select(Function(l) String.Join(",", l.Split(","c).Where(Function(x, i) i <> 2))).ToArray()
+                Assert.Equal({"10,00:20:00.000,GT,car 5,", "0,00:01:01.500,GT,Smith; J,"}, Fields)
+                Assert.False(Editor.NewFastTimeToolStripMenuItem.Enabled)
+                Answering(AddressOf Editor.FromOrbitsToolStripMenuItem.PerformClick, FileDialog, Dialog(Of ImportOrbitsRecords)(
+                    Sub(d)
+                        d.ImportNew.Checked = True
+                        d.ImportNewName.Text = "Knock.hill"
+                        d.TrackDistance.Text = "2"
+                        d.AcceptBTN.PerformClick()
+                    End Sub), Dismiss("Warning"), Dialog(Of ImportOrbitsRecords)(Sub(d) d.CancelBTN.PerformClick()))
+                Assert.Equal({"Brands.3.9.txt"}, Directory.GetFiles(Folder).Select(Function(f) Path.GetFileName(f)))
+            End Using
+        Finally
+            File.Delete(Orbits)
+        End Try
+    End Sub
 End Class

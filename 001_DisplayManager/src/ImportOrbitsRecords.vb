@@ -131,8 +131,8 @@ Public Class ImportOrbitsRecords
                     Using sw As IO.StreamWriter = IO.File.AppendText(TotalTrackName)
                         For Each item As ListViewItem In NewRecordList.Items
                             ' Each line is "0,Time,Date,Class,Comment," with no quoting, so a
-                            ' comma inside a field shifts the later columns.
-                            sw.WriteLine("0," & item.SubItems(0).Text & "," & item.SubItems(1).Text & "," & item.SubItems(2).Text & "," & item.SubItems(3).Text & ",")
+                            ' comma inside the class or comment is written as a semicolon.
+                            sw.WriteLine("0," & item.SubItems(0).Text & "," & item.SubItems(1).Text & "," & item.SubItems(2).Text.Replace(",", ";") & "," & item.SubItems(3).Text.Replace(",", ";") & ",")
                         Next
 
                     End Using
@@ -147,12 +147,15 @@ Public Class ImportOrbitsRecords
         ElseIf ImportNew.Checked = True Then
             'Is new track. Write new track to new file.
             Dim NewTrackName As String = FileLocation + ImportNewName.Text + "." + TrackDistance.Text + ".txt"
-            ' The name follows the Name.Distance.txt pattern that Load parses back into a length.
-            If My.Computer.FileSystem.FileExists(NewTrackName) = False Then
+            ' The name follows the Name.Distance.txt pattern that Load parses back into a length,
+            ' so it needs a name without dots and a distance.
+            If ImportNewName.Text.Length = 0 Or ImportNewName.Text.Contains(".") Or TrackDistance.Text.Length = 0 Then
+                MsgBox("Please enter a track name without dots and a distance.", vbOKOnly, "Warning")
+            ElseIf My.Computer.FileSystem.FileExists(NewTrackName) = False Then
                 If MsgBox("Are you sure?", vbYesNo, "Import?") = vbYes Then
                     Using sw As IO.StreamWriter = IO.File.AppendText(NewTrackName)
                         For Each item As ListViewItem In NewRecordList.Items
-                            sw.WriteLine("0," & item.SubItems(0).Text & "," & item.SubItems(1).Text & "," & item.SubItems(2).Text & "," & item.SubItems(3).Text & ",")
+                            sw.WriteLine("0," & item.SubItems(0).Text & "," & item.SubItems(1).Text & "," & item.SubItems(2).Text.Replace(",", ";") & "," & item.SubItems(3).Text.Replace(",", ";") & ",")
                         Next
                     End Using
 

@@ -155,8 +155,8 @@ Public Class TrackRecords
     End Sub
 
     ''' <summary>
-    ''' Fast times hold one row for each class. A row whose text starts with the class replaces the
-    ''' matching row, otherwise the row is added, or inserted at Edit when Edit is not -1.
+    ''' Fast times hold one row for each class. A row of the same class is replaced, otherwise the
+    ''' row is added, or inserted at Edit when Edit is not -1.
     ''' </summary>
     Private Sub AddItemTimeList(ByVal Edit As Integer, ByVal Time As String, ByVal CarDate As String, ByVal CarClass As String, ByVal Comment As String)
         Dim ItemText(14) As String
@@ -166,9 +166,12 @@ Public Class TrackRecords
         ItemText(3) = Comment
         Dim itm = New ListViewItem(ItemText)
         Dim rIndex As Integer = -1
-        If TimeList.FindItemWithText(CarClass) IsNot Nothing Then
-            rIndex = TimeList.FindItemWithText(CarClass).Index
-        End If
+        For Each item As ListViewItem In TimeList.Items
+            If item.SubItems(2).Text = CarClass Then
+                rIndex = item.Index
+                Exit For
+            End If
+        Next
         If InvokeRequired Then
             Invoke(Sub()
                        If rIndex = -1 Then
@@ -207,10 +210,12 @@ Public Class TrackRecords
                 Dim TrackName As String = filelist.Item(TrackList.FocusedItem.Index)
                 FileLoaded = TrackName
                 ' Line layout is "Laps,Time,Date,Class,Comment,". A lap field of "0" marks a fast
-                ' time. Any other value is the lap count of a total time.
+                ' time. Any other value is the lap count of a total time. A blank or shorter line
+                ' holds no record and is passed over.
                 For Each line As String In System.IO.File.ReadAllLines(FileLocation & TrackName)
                     Console.WriteLine(line)
                     Dim DataLine As String() = line.Split(",")
+                    If DataLine.Length < 5 Then Continue For
                     If DataLine(0) = "0" Then
                         AddItemTimeList(-1, DataLine(1), DataLine(2), DataLine(3), DataLine(4))
                     ElseIf DataLine(0) <> "0" Then
@@ -219,7 +224,12 @@ Public Class TrackRecords
                 Next
             End If
         Catch ex As Exception
-            ' Do Nothing
+            ' A track that could not be read is not saved over: no file is loaded and new times
+            ' stay off until a track is read.
+            FileLoaded = ""
+            NewFastTimeToolStripMenuItem.Enabled = False
+            NewTotalTimeToolStripMenuItem.Enabled = False
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "File could not be read")
         End Try
     End Sub
 
@@ -324,16 +334,17 @@ Public Class TrackRecords
         If My.Computer.FileSystem.FileExists(TrackToDelete) Then
             My.Computer.FileSystem.DeleteFile(TrackToDelete)
         End If
-        ' The lock keeps the reload from loading times. The time lists are then cleared because
-        ' the track they belonged to is gone.
+        ' The lock keeps the reload from loading times. The time lists are then cleared, so no
+        ' track is loaded any more and new times stay off until one is picked.
         TrackListLock = True
-        ' If the deleted track was the one loaded, FileLoaded still names it. SaveFastTimes then
-        ' writes nothing, because it only writes to a file that exists.
         filelist.Clear()
         LoadTracks()
         TrackListLock = False
         ClearDisplays(TimeList)
         ClearDisplays(TotalTimeList)
+        FileLoaded = ""
+        NewFastTimeToolStripMenuItem.Enabled = False
+        NewTotalTimeToolStripMenuItem.Enabled = False
     End Sub
 
     Private Sub DeleteTime()
@@ -367,6 +378,8 @@ Public Class TrackRecords
                 Else
                     ' Rename
                     My.Computer.FileSystem.RenameFile((FileLocation & OldTrackName), TrackName)
+                    ' The times shown are the renamed track's, so they are saved under its new name.
+                    If FileLoaded = OldTrackName Then FileLoaded = TrackName
                 End If
                 TrackListLock = True
                 filelist.Clear()
@@ -489,6 +502,8 @@ Public Class TrackRecords
     ''' <summary>
     ''' Writes fast times first with a "0" lap field, then total times with the laps first. This is
     ''' the layout SelectedIndexChanged reads back. The trailing comma leaves an empty sixth field.
+    ''' Every reader splits the lines at commas, so a comma typed in a class or comment is saved as
+    ''' a semicolon.
     ''' </summary>
     Private Sub SaveFastTimes()
         ' Save to File     - CSV TEXT FILE eg "2.36,20/10/2019,Historic D,Circuit"
@@ -501,10 +516,10 @@ Public Class TrackRecords
             IO.File.Delete(FilePath)                ' delete the existing file
             ' add fast time lines
             For Each item As ListViewItem In TimeList.Items
-                WriteLineList.Add("0," + item.SubItems(0).Text + "," + item.SubItems(1).Text + "," + item.SubItems(2).Text + "," + item.SubItems(3).Text + ",")
+                WriteLineList.Add("0," + item.SubItems(0).Text + "," + item.SubItems(1).Text + "," + item.SubItems(2).Text.Replace(",", ";") + "," + item.SubItems(3).Text.Replace(",", ";") + ",")
             Next
             For Each item As ListViewItem In TotalTimeList.Items
-                WriteLineList.Add(item.SubItems(3).Text + "," + item.SubItems(0).Text + "," + item.SubItems(1).Text + "," + item.SubItems(2).Text + "," & item.SubItems(4).Text + ",")
+                WriteLineList.Add(item.SubItems(3).Text + "," + item.SubItems(0).Text + "," + item.SubItems(1).Text + "," + item.SubItems(2).Text.Replace(",", ";") + "," & item.SubItems(4).Text.Replace(",", ";") + ",")
             Next
             ' Write out the List
             Using file As New StreamWriter(FilePath)
@@ -532,17 +547,21 @@ Public Class TrackRecords
             Dim DeleteOrNot = MsgBox("Are You Sure", MsgBoxStyle.YesNo, "Replace ALL tracks with Import Data?")
             ' Any answer other than No goes ahead.
             If DeleteOrNot <> vbNo Then
-                ' Delete all Tracks
-                DeleteAllTracks()
                 Dim currentTimeList As New ListView
                 Dim currentTotalTimeList As New ListView
                 Try
-                    For Each line As String In System.IO.File.ReadAllLines(OpenFileDialog1.FileName)
+                    ' The file is read before any track is deleted, so one that cannot be read
+                    ' leaves the tracks as they were.
+                    Dim ImportLines As String() = System.IO.File.ReadAllLines(OpenFileDialog1.FileName)
+                    ' Delete all Tracks
+                    DeleteAllTracks()
+                    For Each line As String In ImportLines
                         Dim LineOut As String() = Split(line, ",")
                         ' Skips the header line "Track.Length,Laps,..." and lines whose first
                         ' field is empty. The first field plus ".txt" names the track file, e.g.
                         ' "Brands.3.9" becomes "Brands.3.9.txt". It is used only if that file
                         ' lands directly in the records folder.
+                        If LineOut.Length < 6 Then Continue For     ' A blank or short line holds no record
                         If Not ((LineOut(0) = "Track.Length" Or LineOut(0) = "") And (LineOut(1) = "Laps" Or LineOut(0) = "")) And IsInRecordsFolder(FileLocation + LineOut(0) + ".txt") Then
                             ' AppendText creates the file on its first record, and later lines for
                             ' the same track are appended to it.
@@ -583,11 +602,16 @@ Public Class TrackRecords
     End Function
 
     ''' <summary>
-    ''' Deletes every file in the folder, whatever its extension, and resets filelist and TrackList
-    ''' to empty.
+    ''' Deletes every file in the folder, whatever its extension, and resets filelist and the lists
+    ''' to empty, with no track loaded.
     ''' </summary>
     Private Sub DeleteAllTracks()
         ClearDisplays(TrackList)
+        ClearDisplays(TimeList)
+        ClearDisplays(TotalTimeList)
+        FileLoaded = ""
+        NewFastTimeToolStripMenuItem.Enabled = False
+        NewTotalTimeToolStripMenuItem.Enabled = False
         filelist = New List(Of String)
         Dim RecordsDir As New DirectoryInfo(FileLocation)
         For Each File In RecordsDir.GetFiles
@@ -630,6 +654,7 @@ Public Class TrackRecords
                         For Each line As String In System.IO.File.ReadAllLines(File.FullName)
                             Console.WriteLine(line)
                             Dim DataLine As String() = line.Split(",")
+                            If DataLine.Length < 5 Then Continue For     ' A blank or short line holds no record
                             ' write one line for each record
                             Sw.WriteLine(Track + "," + DataLine(0) + "," + DataLine(1) + "," + DataLine(2) + "," & DataLine(3) + "," + DataLine(4) + ",")
                         Next
@@ -664,6 +689,10 @@ Public Class TrackRecords
                     SaveTimes(NewListView, ImportOrbitsRecord.NewName)
                     ClearDisplays(TimeList)
                     ClearDisplays(TotalTimeList)
+                    ' No track is loaded until one is picked.
+                    FileLoaded = ""
+                    NewFastTimeToolStripMenuItem.Enabled = False
+                    NewTotalTimeToolStripMenuItem.Enabled = False
                     TrackListLock = True
                     filelist.Clear()
                     LoadTracks()
@@ -677,8 +706,8 @@ Public Class TrackRecords
 
     ''' <summary>
     ''' Item columns are the raw file fields: 0 laps, 1 time, 2 date, 3 class, 4 comment. Fast times
-    ''' keep one row for each class, holding the faster time. Total times are always added. Each
-    ''' line needs at least five comma fields.
+    ''' keep one row for each class, holding the faster time. Total times are always added. A line
+    ''' of fewer than five comma fields holds no record and is left out.
     ''' </summary>
     Private Function FixFastTime(ByVal inListView As ListView, ByVal itemToAdd As String) As ListView
         Dim ListView1 As ListView = inListView
@@ -687,6 +716,7 @@ Public Class TrackRecords
         ListView1.FullRowSelect = True
         Dim Trackitm As String() = New String(5) {}
         Dim iMatch As String() = itemToAdd.Split(",")
+        If iMatch.Length < 5 Then Return ListView1
         Trackitm(0) = iMatch(0)
         Trackitm(1) = iMatch(1)
         Trackitm(2) = iMatch(2)
@@ -695,9 +725,12 @@ Public Class TrackRecords
         Dim itm = New ListViewItem(Trackitm)
         If iMatch(0) = "0" Then        ' Fast Time
             Dim index As Integer = -1
-            If ListView1.FindItemWithText(iMatch(3)) IsNot Nothing Then
-                index = ListView1.FindItemWithText(iMatch(3)).Index
-            End If
+            For Each item As ListViewItem In ListView1.Items
+                If item.SubItems(0).Text = "0" And item.SubItems(3).Text = iMatch(3) Then
+                    index = item.Index
+                    Exit For
+                End If
+            Next
             If index = -1 Then
                 ListView1.Items.Add(itm)
             Else
@@ -750,6 +783,10 @@ Public Class TrackRecords
             ' Update Lists to reload the lists after the update
             ClearDisplays(TimeList)
             ClearDisplays(TotalTimeList)
+            ' No track is loaded until one is picked.
+            FileLoaded = ""
+            NewFastTimeToolStripMenuItem.Enabled = False
+            NewTotalTimeToolStripMenuItem.Enabled = False
             TrackListLock = True
             filelist.Clear()
             LoadTracks()
@@ -782,6 +819,7 @@ Public Class TrackRecords
             For Each line As String In System.IO.File.ReadAllLines(File.FullName)
                 Console.WriteLine(line)
                 Dim DataLine As String() = line.Split(",")
+                If DataLine.Length < 5 Then Continue For     ' A blank or short line holds no record
                 ' write one line for each record
                 CSVfile.Add(Track + "," + DataLine(0) + "," + DataLine(1) + "," + DataLine(2) + "," & DataLine(3) + "," + DataLine(4) + ",")
             Next
