@@ -205,7 +205,7 @@ Public Class RecordsTests
             Using Editor = OpenEditor("Brands.3.9.txt", "0,00:01:02.000,01-01-2020,GT,car 5," & vbLf & "10,00:20:00.000,01-01-2020,GT,car 5," & vbLf,
                                       "Oulton.4.txt", "0,00:01:30.000,01-01-2020,GT,car 2," & vbLf)
                 Editor.SaveFileDialog1.FileName = Csv
-                Answering(AddressOf Editor.ToCSVFileToolStripMenuItem.PerformClick, FileDialog)
+                Answering(AddressOf Editor.ToCSVFileToolStripMenuItem.PerformClick, SaveAs)
                 Assert.Equal({"Track.Length,Laps,Time,Date,Class,Comment", "Brands.3.9,0,00:01:02.000,01-01-2020,GT,car 5,",
                               "Brands.3.9,10,00:20:00.000,01-01-2020,GT,car 5,", "Oulton.4,0,00:01:30.000,01-01-2020,GT,car 2,"}, File.ReadAllLines(Csv).OrderBy(Function(l) Not l.StartsWith("Track")).ThenBy(Function(l) l))
                 Assert.Equal(2, Editor.filelist.Count)

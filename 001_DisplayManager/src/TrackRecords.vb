@@ -31,6 +31,10 @@ Public Class TrackRecords
     ''' Edit and Delete act on.
     ''' </summary>
     Public SenderName As String = ""
+    ''' <summary>
+    ''' The menu shown by the last right click. The next right click disposes it.
+    ''' </summary>
+    Dim RightMenu As ContextMenuStrip
 
     Private Sub TrackList_ColumnWidthChanged(sender As Object, e As ColumnWidthChangedEventArgs) Handles TrackList.ColumnWidthChanged, TimeList.ColumnWidthChanged, TotalTimeList.ColumnWidthChanged
         ' sender is late-bound, so any of the three lists works here. This replaces the "Track
@@ -282,7 +286,9 @@ Public Class TrackRecords
     Private Sub TrackList_MouseUp(sender As Object, e As MouseEventArgs) Handles TrackList.MouseUp, TimeList.MouseUp, TotalTimeList.MouseUp
         SenderName = sender.Name.ToString
         If e.Button = Windows.Forms.MouseButtons.Right Then
+            If RightMenu IsNot Nothing Then RightMenu.Dispose()
             Dim m As New ContextMenuStrip
+            RightMenu = m
             ' Add Header Lines as Non selectable
             If Not IsNothing(CType(sender, ListView).FocusedItem) Then
                 Dim TextLine As String = ""
@@ -624,9 +630,8 @@ Public Class TrackRecords
 
     Private Sub ToCSVFileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ToCSVFileToolStripMenuItem.Click
         Try
-            SaveFileDialog1.ShowDialog()
-            ' An empty name means no file was chosen.
-            If SaveFileDialog1.FileName = "" Then
+            ' A cancelled dialog or an empty name means no file was chosen.
+            If SaveFileDialog1.ShowDialog() <> DialogResult.OK OrElse SaveFileDialog1.FileName = "" Then
                 ' do Nothing
             Else
                 ' check for file in location
