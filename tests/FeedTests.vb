@@ -224,7 +224,8 @@ Public Class FeedTests
     Public Sub FastLapIsSavedWithAutoUpdateAndNotWhileNewRecordsAreDisabled()
         Dim Main As Form1 = NewMainWindow()
         Dim Track As String = ""
-        Dim Records As String = RecordFile(Track, "0,00:01:30.000,01-01-2020,Formula Ford,3" & vbLf & "0,00:01:20.000,01-01-2020,Sports Sedans,4" & vbLf)
+        ' A blank line at the end of the file holds no record.
+        Dim Records As String = RecordFile(Track, "0,00:01:30.000,01-01-2020,Formula Ford,3" & vbLf & "0,00:01:20.000,01-01-2020,Sports Sedans,4" & vbLf & vbLf)
         StartServer("127.0.0.1", Race.Replace("Test Raceway", Track))
         Main.EnableAutoUpdateToolStripMenuItem.PerformClick()
         Main.DisableNewRecordsToolStripMenuItem.PerformClick()

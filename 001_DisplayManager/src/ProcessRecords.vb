@@ -61,9 +61,9 @@ Module ProcessRecords
             For Each Record As String In PrimaryTrackRecords
                 Dim RecordSplit = Record.Split(","c)
 
-                ' Only lap-count "0" rows of the same class compete. Every row needs at least four
-                ' comma fields.
-                If RecordSplit(0) = "0" And RecordSplit(3) = CarClass Then
+                ' Only lap-count "0" rows of the same class compete. A row of fewer than four comma
+                ' fields, such as a blank line, holds no record and is kept as it is.
+                If RecordSplit.Length > 3 AndAlso RecordSplit(0) = "0" AndAlso RecordSplit(3) = CarClass Then
                     ' Only a time that ReturnFaster picks and whose text differs from the stored
                     ' one replaces it, so an identical time keeps the holder.
                     If uniFunctions.ReturnFaster(RecordSplit(1), FastTime) = FastTime And RecordSplit(1) <> FastTime Then
@@ -162,7 +162,8 @@ Module ProcessRecords
         End If
 
 
-        If SecondaryDistance <> 0 And SecondaryTrack <> "" AndAlso System.IO.Directory.Exists(Filelocation & SecondaryTrack & "." & SecondaryDistance & ".txt") Then
+        If SecondaryDistance <> 0 And SecondaryTrack <> "" AndAlso System.IO.File.Exists(Filelocation & SecondaryTrack & "." & SecondaryDistance & ".txt") Then
+            SecondaryTrackRecords = System.IO.File.ReadAllLines(Filelocation & SecondaryTrack & "." & SecondaryDistance & ".txt")
             SecondaryTrackLoaded = True
         End If
 
