@@ -173,7 +173,7 @@ Public Class RecordsFromServer
 
         Dim FoundItem As Integer = -1
         If TimeList.FindItemWithText(CarClass) IsNot Nothing Then
-            FoundItem = TimeList.FindItemWithText(CarClass).Index()
+            FoundItem = TimeList.Items.Cast(Of ListViewItem)().ToList().FindIndex(Function(RL) RL.SubItems(2).Text = CarClass)
         End If
 
         If Me.InvokeRequired Then
@@ -211,7 +211,7 @@ Public Class RecordsFromServer
 
         If e.Button = MouseButtons.Right Then
             Dim contextMenuStrip1 As ContextMenuStrip = New ContextMenuStrip()
-            If Not IsNothing(TrackList.FocusedItem) Then
+            If Not IsNothing(TrackList.FocusedItem) AndAlso Not IsNothing(CType(sender, ListView).FocusedItem) Then
                 Dim temp As String = ""
                 If SenderName = "TrackList" Then
                     temp = TrackList.Items(TrackList.FocusedItem.Index).Text
@@ -275,7 +275,7 @@ Public Class RecordsFromServer
         TrackListLock = True
         Dim ItemNum As Integer = TrackList.FocusedItem.Index
         V_TrackList.RemoveAt(ItemNum)
-        For i As Integer = ItemNum To 50 - 1
+        For i As Integer = ItemNum To V_Times.Length - 2
             V_Times(i) = V_Times(i + 1)
         Next
         TrackList.Items.RemoveAt(ItemNum)
@@ -323,7 +323,7 @@ Public Class RecordsFromServer
         Try
             Dim temp As DialogResult = NewTrack.ShowDialog()
             If temp = System.Windows.Forms.DialogResult.OK Then
-                Dim NewName As String = NewTrack.TrackNameOut & "." & NewTrack.TrackDistanceOut & ".txt"
+                Dim NewName As String = NewTrack.TrackNameOut & "." & NewTrack.TrackDistanceOut
                 If NewName <> StartName Then
                     V_TrackList.Item(TrackList.FocusedItem.Index) = NewName
                     TrackList.Items(TrackList.FocusedItem.Index).SubItems(0).Text = NewTrack.TrackNameOut
@@ -415,7 +415,8 @@ Public Class RecordsFromServer
     Private Sub ConnectBTN_Click(sender As Object, e As EventArgs) Handles ConnectBTN.Click
         If ConnectBTN.Text = "Connect" Then
             V_TrackList = New List(Of String)
-            For i As Integer = 0 To 50 - 1
+            TempCSVFile.Clear()
+            For i As Integer = 0 To V_Times.Length - 1
                 V_Times(i) = New List(Of String)
             Next
 
@@ -437,6 +438,8 @@ Public Class RecordsFromServer
             UsernameTB.Enabled = True
             ServerThreadRun = False
             ServerThread.Abort()
+            ServertcpClient.Close()
+            ServerNetworkStream = Nothing
         End If
 
 
@@ -519,6 +522,13 @@ Public Class RecordsFromServer
             Dim numberOfBytesRead As Integer
             If Not ServerNetworkStream Is Nothing Then
                 numberOfBytesRead = ServerNetworkStream.Read(readBuffer, 0, readBuffer.Length)
+                ' A reply longer than the buffer, or split on the way, is read on to its line end.
+                Do While numberOfBytesRead > 0 AndAlso readBuffer(numberOfBytesRead - 1) <> 10 AndAlso readBuffer(numberOfBytesRead - 1) <> 13
+                    If numberOfBytesRead = readBuffer.Length Then ReDim Preserve readBuffer(2 * readBuffer.Length)
+                    Dim More As Integer = ServerNetworkStream.Read(readBuffer, numberOfBytesRead, readBuffer.Length - numberOfBytesRead)
+                    If More = 0 Then Exit Do
+                    numberOfBytesRead += More
+                Loop
             Else
                 Exit Sub
             End If
@@ -572,6 +582,8 @@ Public Class RecordsFromServer
             End If
         Catch ex As Threading.ThreadAbortException
         Catch ex As System.IO.IOException
+            MsgBox("Server Connection has failed.", MsgBoxStyle.Critical, "ERROR")
+            ServerThreadRun = False
         End Try
 
 
@@ -624,10 +636,12 @@ Public Class RecordsFromServer
                 temp = RL
                 If RL <> "" Then
                     Dim splitLine() As String = Split(RL, ",", , CompareMethod.Binary)
+                    If splitLine.Length < 6 Then Continue For
                     If Not ((splitLine(0) = "Track.Length" Or splitLine(0) = "") And (splitLine(1) = "Laps" Or splitLine(1) = "")) Then 'Skip First Line
                         If Not V_TrackList.Contains(splitLine(0)) Then
                             V_TrackList.Add(splitLine(0))
                             Dim TempNum As Integer = V_TrackList.IndexOf(splitLine(0))
+                            If TempNum >= V_Times.Length Then ReDim Preserve V_Times(TempNum)
                             If V_Times(TempNum) Is Nothing Then
                                 V_Times(TempNum) = New List(Of String)
                             End If
@@ -671,6 +685,8 @@ Public Class RecordsFromServer
         If PasswordCB.Checked = False Then
             My.Settings.ServerRecordsPassword = Encrypt("", "")
         End If
+        ' A download still running is ended as Disconnect ends it.
+        If ConnectBTN.Text = "Disconnect" Then ConnectBTN_Click(ConnectBTN, EventArgs.Empty)
     End Sub
 
     Private Sub MergeBTN_Click(sender As Object, e As EventArgs) Handles MergeBTN.Click
