@@ -29,9 +29,8 @@ Public Class RecordsToServer
     Public TempCSVFile As New List(Of String)
     Dim V_TrackList As New List(Of String)
     ''' <summary>
-    ''' Holds 51 slots. Slot i holds the time rows of V_TrackList(i), so both lists must stay
-    ''' index-aligned. A 52nd distinct track makes ImportList throw and stops the import at that
-    ''' row.
+    ''' Holds 51 slots at first. Slot i holds the time rows of V_TrackList(i), so both lists must
+    ''' stay index-aligned. ImportList adds a slot for each track past the 51st.
     ''' </summary>
     Dim V_Times(50) As List(Of String)
     Private Sub RecordsToServer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -185,9 +184,9 @@ Public Class RecordsToServer
 
         Dim TheTrackItem As Integer = -1
 
-        ' One fastest lap is kept per class. The row FindItemWithText returns for CarClass is
-        ' overwritten rather than a second row being added.
-        If TimeList.FindItemWithText(CarClass) IsNot Nothing Then TheTrackItem = TimeList.FindItemWithText(CarClass).Index
+        ' One fastest lap is kept per class. The row whose class is CarClass is overwritten rather
+        ' than a second row being added.
+        If TimeList.FindItemWithText(CarClass) IsNot Nothing Then TheTrackItem = TimeList.Items.Cast(Of ListViewItem)().ToList().FindIndex(Function(lvw) lvw.SubItems(2).Text = CarClass)
 
         If Me.InvokeRequired Then
             Me.Invoke(New Action(Sub()
@@ -268,8 +267,8 @@ Public Class RecordsToServer
         Dim IndexDelete As Integer = TrackList.FocusedItem.Index
         V_TrackList.RemoveAt(IndexDelete)
         ' Shifts later slots down one place so V_Times stays aligned with V_TrackList after the
-        ' removal. i1 + 1 reaches at most 50, the last slot, which keeps its old value.
-        For i1 = IndexDelete To 49
+        ' removal. i1 + 1 reaches at most the last slot, which keeps its old value.
+        For i1 = IndexDelete To V_Times.Length - 2
             V_Times(i1) = V_Times(i1 + 1)
         Next
         TrackList.Items.RemoveAt(IndexDelete)
@@ -321,7 +320,7 @@ Public Class RecordsToServer
                 .TrackDistanceOut = TrackList.Items(TrackList.FocusedItem.Index).SubItems(1).Text.Split(" ")(0)
             End With
             If AR.ShowDialog() = DialogResult.OK Then
-                Dim StrNewFile = AR.TrackNameOut & "." & AR.TrackDistanceOut & ".txt"
+                Dim StrNewFile = AR.TrackNameOut & "." & AR.TrackDistanceOut
                 If StrNewFile <> PrevTrackName Then
                     V_TrackList.Item(TrackList.FocusedItem.Index) = StrNewFile
                     TrackList.Items(TrackList.FocusedItem.Index).SubItems(0).Text = AR.TrackNameOut
@@ -394,8 +393,12 @@ Public Class RecordsToServer
             ConnectBTN.Text = "Disconnect"
             PasswordTB.Enabled = False
             UsernameTB.Enabled = False
-            ' The username is captured here, on the UI thread, for use in the upload payload.
+            ' The username and password are captured here, on the UI thread, for use in the login
+            ' and the upload payload.
             username = UsernameTB.Text
+            password = PasswordTB.Text
+            ' Each new connection logs in before it uploads.
+            uploadData = False
             ' A Thread object cannot be started twice, so each Connect creates a new one.
             ServerThread = New Threading.Thread(AddressOf ServerRun)
             ServerThreadRun = True
@@ -407,7 +410,11 @@ Public Class RecordsToServer
             UsernameTB.Enabled = True
             ServerThreadRun = False
             ' Abort raises ThreadAbortException in the worker, which ServerProcessStream catches.
+            ' The worker's own clean-up is then skipped, so it is done here.
             ServerThread.Abort()
+            ServertcpClient.Close()
+            ServerNetworkStream = Nothing
+            UploadBTN.Enabled = False
         End If
 
     End Sub
@@ -478,18 +485,19 @@ Public Class RecordsToServer
     Dim uploadData As Boolean = False
     Dim uploadNow As Boolean = False
     Dim username As String = ""
+    Dim password As String = ""
     Public Sub ServerProcessStream()
         Try
             Dim ServerSplit() As String = Nothing
             Dim ServerData(5000) As Byte
 
             ' uploadData False is the login phase. Each pass sends a fresh login and waits up to 5
-            ' s for a reply. A timeout raises IOException, which is caught, so the next pass
-            ' simply logs in again.
+            ' s for a reply. A timeout raises IOException, which ends the connection like any
+            ' other error.
             If uploadData = False Then
                 ' Login frame: "$", the encrypted text "2*user*password", then CR. The current
                 ' time is passed as the second argument both here and when decrypting the reply.
-                Dim senddata As Byte() = System.Text.Encoding.ASCII.GetBytes("$" & Encryption.Encrypt("2*" & UsernameTB.Text & "*" & PasswordTB.Text, Date.Now) & Chr(13))
+                Dim senddata As Byte() = System.Text.Encoding.ASCII.GetBytes("$" & Encryption.Encrypt("2*" & username & "*" & password, Date.Now) & Chr(13))
                 ServerNetworkStream.Write(senddata, 0, senddata.Length)
                 ServerNetworkStream.ReadTimeout = 5000
                 Dim Datalen As Integer
@@ -562,9 +570,9 @@ Public Class RecordsToServer
             End If
 
         Catch ex As System.Threading.ThreadAbortException
-        Catch ex As System.IO.IOException
         Catch ex As Exception
-
+            If Not isShutdown Then MsgBox("Server Connection has failed.", vbExclamation Or vbOKOnly, "Error")
+            ServerThreadRun = False
         End Try
     End Sub
     Private Sub ClearDisplays(objToClear As Object)
@@ -624,14 +632,15 @@ Public Class RecordsToServer
                 ErrMessage = strLine
                 If Not strLine = "" Then
                     Dim strTrackName() As String = Strings.Split(strLine, ",")
-                    ' Skips the header row, and any row whose first field is "Track.Length" or
-                    ' blank while its second field is "Laps" or blank. Every other row needs at
-                    ' least six comma-separated fields. A shorter row throws here, and because the
-                    ' Try wraps the whole loop, the rows after it are not imported.
+                    ' Skips a row of fewer than six comma-separated fields, the header row, and any
+                    ' row whose first field is "Track.Length" or blank while its second field is
+                    ' "Laps" or blank.
+                    If strTrackName.Length < 6 Then Continue For
                     If Not ((strTrackName(0) = "Track.Length" Or strTrackName(0) = "") And (strTrackName(1) = "Laps" Or strTrackName(1) = "")) Then
                         If Not V_TrackList.Contains(strTrackName(0)) Then
                             V_TrackList.Add(strTrackName(0))
                             Dim i As Integer = V_TrackList.IndexOf(strTrackName(0))
+                            If i >= V_Times.Length Then ReDim Preserve V_Times(i)
                             If V_Times(i) Is Nothing Then V_Times(i) = New List(Of String)
                         End If
                         Dim x As Integer = V_TrackList.IndexOf(strTrackName(0))
@@ -682,6 +691,9 @@ Public Class RecordsToServer
         ' time.
         If UsernameCB.Checked = False Then My.Settings.ServerRecordsUsername = Encryption.Encrypt("", "")
         If PasswordCB.Checked = False Then My.Settings.ServerRecordsPassword = Encryption.Encrypt("", "")
+        ' A worker still connected ends on its next pass and closes its connection.
+        isShutdown = True
+        ServerThreadRun = False
     End Sub
     Private Sub UploadBTN_Click(sender As Object, e As EventArgs) Handles UploadBTN.Click
         If MsgBox("Are you sure you want to delete all tracks info and replace with these ones?" & vbLf & "This will delete all tracks on the server." _
