@@ -318,4 +318,126 @@ Public Class RecordsTests
             Assert.Equal(Expected, File.ReadAllText(ServerFolder & "alice.csv"))
         End Using
     End Sub
+
+    ''' <summary>The stand-in's next line within five seconds: it prints "Closed" as a connection ends.</summary>
+    Private Function ServerSays() As String
+        Dim Line = Server.StandardOutput.ReadLineAsync()
+        Return If(Line.Wait(5000), Line.Result, Nothing)
+    End Function
+
+    ''' <summary>
+    ''' Focuses row index of a server dialog's list and, unless item is 0, picks Edit (1) or
+    ''' Delete (2) from the right-click menu, as the menu item would call RightClickMenu.
+    ''' </summary>
+    Private Shared Sub DialogMenu(dialog As Form, list As ListView, index As Integer, item As Integer)
+        list.Items(index).Focused = True
+        list.Items(index).Selected = True
+        dialog.GetType().GetField("SenderName").SetValue(dialog, list.Name)
+        If item > 0 Then dialog.GetType().GetMethod("RightClickMenu", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dialog, {New ToolStripMenuItem With {.Tag = item}, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Answers OK to a message box captioned Error.</summary>
+    Private Shared ReadOnly Failed As Func(Of Form, Boolean) =
+        Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Text.ToUpper() = "ERROR" AndAlso Dialog(Of Form)(Sub(box) box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick())(f)
+
+    <Fact>
+    Public Sub DownloadAgainRenameAndMergeKeepEachRecordOnceUnderTheNewName()
+        ' More tracks, and more text, than one read of the reply holds.
+        StartServer("Track.Length,Laps,Time,Date,Class,Comment" & vbLf & "Donington.4,0,00:01:10.000,02-02-2021,GT2,server gt2," & vbLf &
+                    "Donington.4,0,00:01:12.000,02-02-2021,GT,server gt," & vbLf &
+                    String.Concat(Enumerable.Range(1, 80).Select(Function(i) "Filler" & i & ".1,0,00:01:00.000,01-01-2020,GT,filler," & vbLf)))
+        Using Editor = OpenEditor()
+            Dim Shown As Integer, NoRowMenu As Exception = Nothing
+            Answering(AddressOf Editor.FromServerToolStripMenuItem1.PerformClick,
+                      Dialog(Of RecordsFromServer)(Sub(d) LogIn(d.UsernameTB, d.PasswordTB, {}, d.ConnectBTN)),
+                      Dialog(Of RecordsFromServer)(Sub(d) d.ConnectBTN.PerformClick(), Function(d) d.MergeBTN.Enabled And d.ConnectBTN.Text = "Connect"),
+                      Dialog(Of RecordsFromServer)(Sub(d)
+                                                       DialogMenu(d, d.TrackList, 0, 0)
+                                                       Shown = d.TimeList.Items.Count
+                                                       ' A right-click on the times with no time row focused.
+                                                       NoRowMenu = Record.Exception(Sub() GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(d.TimeList, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)}))
+                                                       DialogMenu(d, d.TrackList, 0, 1)
+                                                       d.MergeBTN.PerformClick()
+                                                   End Sub, Function(d) d.ConnectBTN.Text = "Connect" And d.TrackList.Items.Count = 81),
+                      Dialog(Of AddTrackRecord)(Sub(a)
+                                                    a.TrackNameTB.Text = "Silverstone"
+                                                    a.OKBTN.PerformClick()
+                                                End Sub), Yes)
+            Assert.Equal(2, Shown)
+            Assert.Null(NoRowMenu)
+            Assert.Equal({"0,00:01:10.000,02-02-2021,GT2,server gt2", "0,00:01:12.000,02-02-2021,GT,server gt"}, Lines("Silverstone.4.txt"))
+            Assert.Equal(81, Directory.GetFiles(Folder).Length)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UploadAfterAReconnectSendsEveryTrackAndClassUnderTheNewName()
+        StartServer("")
+        Using Editor = OpenEditor({"Brands.3.9.txt", "0,00:01:00.000,01-01-2020,GT2,car 1," & vbLf & "0,00:01:02.000,01-01-2020,GT,car 2," & vbLf}.Concat(
+                                  Enumerable.Range(1, 51).SelectMany(Function(i) {"Filler" & i & ".1.txt", "0,00:01:00.000,01-01-2020,GT,filler," & vbLf})).ToArray())
+            Dim StillOffered As Boolean, Closed As String = Nothing, Shown As Integer
+            Answering(AddressOf Editor.ToServerToolStripMenuItem.PerformClick,
+                      Dialog(Of RecordsToServer)(Sub(d) LogIn(d.UsernameTB, d.PasswordTB, {}, d.ConnectBTN)),
+                      Dialog(Of RecordsToServer)(Sub(d)
+                                                     d.ConnectBTN.PerformClick()
+                                                     StillOffered = d.UploadBTN.Enabled
+                                                     Closed = ServerSays()
+                                                     d.ConnectBTN.PerformClick()
+                                                 End Sub, Function(d) d.UploadBTN.Enabled),
+                      Dialog(Of RecordsToServer)(Sub(d)
+                                                     Dim Row As Integer = d.TrackList.FindItemWithText("Brands").Index
+                                                     DialogMenu(d, d.TrackList, Row, 0)
+                                                     Shown = d.TimeList.Items.Count
+                                                     DialogMenu(d, d.TrackList, Row, 1)
+                                                     d.UploadBTN.PerformClick()
+                                                 End Sub, Function(d) d.UploadBTN.Enabled),
+                      Dialog(Of AddTrackRecord)(Sub(a)
+                                                    a.TrackNameTB.Text = "Silverstone"
+                                                    a.OKBTN.PerformClick()
+                                                End Sub), Yes)
+            Assert.False(StillOffered)
+            Assert.Equal("Closed", Closed)
+            Assert.Equal(2, Shown)
+            Dim Expected = {"Silverstone.3.9,0,00:01:00.000,01-01-2020,GT2,car 1,", "Silverstone.3.9,0,00:01:02.000,01-01-2020,GT,car 2,"}.Concat(
+                Enumerable.Range(1, 51).Select(Function(i) "Filler" & i & ".1,0,00:01:00.000,01-01-2020,GT,filler,")).OrderBy(Function(l) l).ToArray()
+            Dim Until As Date = Date.Now.AddSeconds(5)
+            Do While Not File.ReadAllLines(ServerFolder & "alice.csv").OrderBy(Function(l) l).SequenceEqual(Expected) And Date.Now < Until
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.Equal(Expected, File.ReadAllLines(ServerFolder & "alice.csv").OrderBy(Function(l) l))
+            Assert.Equal("Closed", ServerSays())
+            ' Closed while connected, the window ends its connection.
+            Answering(AddressOf Editor.ToServerToolStripMenuItem.PerformClick,
+                      Dialog(Of RecordsToServer)(Sub(d) LogIn(d.UsernameTB, d.PasswordTB, {}, d.ConnectBTN)),
+                      Dialog(Of RecordsToServer)(Sub(d) d.Close(), Function(d) d.UploadBTN.Enabled))
+            Assert.Equal("Closed", ServerSays())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AServerThatHangsUpIsReportedAndLeftInBothDialogs()
+        Dim Listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, Port)
+        Listener.Start()
+        Dim HangUp As New Threading.Thread(Sub()
+                                               Try
+                                                   Do
+                                                       Listener.AcceptTcpClient().Close()
+                                                   Loop
+                                               Catch ex As Net.Sockets.SocketException
+                                               End Try
+                                           End Sub) With {.IsBackground = True}
+        HangUp.Start()
+        Try
+            Using Editor = OpenEditor("Brands.3.9.txt", "0,00:01:02.000,01-01-2020,GT,car 5," & vbLf)
+                Answering(AddressOf Editor.FromServerToolStripMenuItem1.PerformClick,
+                          Dialog(Of RecordsFromServer)(Sub(d) LogIn(d.UsernameTB, d.PasswordTB, {}, d.ConnectBTN)), Failed,
+                          Dialog(Of RecordsFromServer)(Sub(d) d.Close(), Function(d) d.ConnectBTN.Text = "Connect"))
+                Answering(AddressOf Editor.ToServerToolStripMenuItem.PerformClick,
+                          Dialog(Of RecordsToServer)(Sub(d) LogIn(d.UsernameTB, d.PasswordTB, {}, d.ConnectBTN)), Failed,
+                          Dialog(Of RecordsToServer)(Sub(d) d.Close(), Function(d) d.ConnectBTN.Text = "Connect"))
+            End Using
+        Finally
+            Listener.Stop()
+        End Try
+    End Sub
 End Class

@@ -5,7 +5,7 @@
 '   "1*user*password"  -> the user's records, "There is no file in Directory." or "False"
 '   "2*user*password"  -> "OK" or "False" (logs this connection in for uploading)
 '   "3*user*records"   -> after a login as that user, replaces the user's records (no reply)
-' "There was an error." answers a request that fails.
+' "There was an error." answers a request that fails. "Closed" is printed as a connection ends.
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
@@ -81,6 +81,7 @@ Module RecordsServer
                 End Try
             Loop
         End Using
+        Console.WriteLine("Closed")
     End Sub
 
     Function Valid(Parts As String()) As Boolean
