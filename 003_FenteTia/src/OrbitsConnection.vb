@@ -120,15 +120,15 @@ Public Class OrbitsConnection
             'create a new thread
             If Running Then
                 ' A reader thread is started only when none exists or the previous one has ended.
-                ' Calling Connect on a live connection only extends the silence window.
+                ' Calling Connect on a live connection only extends the silence window, and a
+                ' reader still ending after a stop carries on and connects to the new address.
+                ThreadRun = True
                 If OThread Is Nothing Then
-                    ThreadRun = True
 
                     OThread = New System.Threading.Thread(AddressOf Run)
                     OThread.IsBackground = True
                     OThread.Start()
                 ElseIf Not OThread.IsAlive Then
-                    ThreadRun = True
                     OThread = New System.Threading.Thread(AddressOf Run)
                     OThread.IsBackground = True
                     OThread.Start()
@@ -137,9 +137,9 @@ Public Class OrbitsConnection
                 ' Clearing ThreadRun makes the reader thread report status 2 and leave its loop
                 ' after its current pass. That pass may still be blocked in Read for up to the
                 ' 5-second ReadTimeout.
+                ThreadRun = False
                 OtcpClient.Close()
                 ONetworkStream = Nothing
-                ThreadRun = False
 
                 _Laps = 0
                 _Run = "--"
@@ -234,9 +234,9 @@ Public Class OrbitsConnection
             Dim i As Int32
             data = Nothing
             ' Loop to receive all the data sent by the client.
-            ONetworkStream.ReadTimeout = 5000
 
             If ONetworkStream IsNot Nothing Then
+                ONetworkStream.ReadTimeout = 5000
                 ' A read timeout raises IOException. It is caught below and passed to SendError,
                 ' and the Run loop keeps going.
                 i = ONetworkStream.Read(bytes, 0, bytes.Length)
@@ -246,13 +246,14 @@ Public Class OrbitsConnection
             End If
             If i > 0 Then
                 ' Translate data bytes to a ASCII string.
-                data = System.Text.Encoding.ASCII.GetString(bytes, 0, i)
+                data = StrIn & System.Text.Encoding.ASCII.GetString(bytes, 0, i)
 
                 ' Process the data sent by the client.
                 Lines = Split(data, vbCrLf)
-                ' A chunk whose text begins with CRLF has an empty first element and is skipped as
-                ' a whole.
-                If Lines(0).Length > 0 Then
+                ' The last piece has no CRLF yet and waits in StrIn for the next read.
+                StrIn = Lines(Lines.Length - 1)
+                ReDim Preserve Lines(Lines.Length - 2)
+                If Lines.Length > 0 Then
                     For Each Line As String In Lines
                         If InStr(Line, "$") = 1 Then
                             MessageManager(Line)
@@ -283,6 +284,7 @@ Public Class OrbitsConnection
             ' A fresh client is created for each attempt because a closed TcpClient cannot be
             ' connected again.
             OtcpClient = New TcpClient()
+            StrIn = ""
             OtcpClient.Connect(IP, Port)
             ONetworkStream = OtcpClient.GetStream
             If ONetworkStream.CanWrite = False Or ONetworkStream.CanRead = False Then

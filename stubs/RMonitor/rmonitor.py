@@ -12,6 +12,8 @@ Race file, one item a line ('#' starts a comment):
     heartbeat LAPSTOGO FLAG            -> one tick: $F; FLAG Green, Yellow, Red, Finish or None
                                           (laps to go 9999 = a timed session)
     pass REGNO LAPTIME                 -> $J, then $G race and $H qualifying positions
+    split CHARS                        -> the next item's records go out in two writes half a
+                                          second apart, the first ending CHARS characters in
 A passing car with no competitor line is announced as timing servers do for an unknown
 transponder: $A with its transponder as RegNo and no number or class. After the file, the last
 heartbeat repeats every tick until the client leaves.
@@ -34,17 +36,25 @@ def seconds(text):
 def play(conn, items, tick):
     def send(*fields):
         parts = [str(f) if isinstance(f, int) else '"%s"' % f for f in fields[1:]]
-        conn.sendall((",".join([fields[0]] + parts) + "\r\n").encode("ascii"))
+        record = (",".join([fields[0]] + parts) + "\r\n").encode("ascii")
+        if held is None:
+            conn.sendall(record)
+        else:
+            held.append(record)
 
     def heartbeat():
         flag = "" if beat[1] == "None" else beat[1]
         send("$F", beat[0], "00:00:00", time.strftime("%H:%M:%S"), hms(time.time() - start)[:8], flag.ljust(6))
 
     known, laps, total, best, bestlap = set(), {}, {}, {}, {}
+    held, cut = None, 0
     start = time.time()
     beat = (9999, "None")
     send("$I", time.strftime("%H:%M:%S.000"), time.strftime("%d %b %y"))
     for kind, args in items:
+        if kind == "split":
+            held, cut = [], int(args[0])
+            continue
         if kind == "track":
             send("$E", "TRACKNAME", " ".join(args[:-1]))
             send("$E", "TRACKLENGTH", args[-1])
@@ -75,6 +85,11 @@ def play(conn, items, tick):
                 send("$G", pos, car, laps[car], hms(total[car]))
             for pos, car in enumerate(sorted(best, key=lambda c: best[c]), 1):
                 send("$H", pos, car, bestlap[car], hms(best[car]))
+        if held is not None:
+            records, held = b"".join(held), None
+            conn.sendall(records[:cut])
+            time.sleep(0.5)
+            conn.sendall(records[cut:])
     while True:
         heartbeat()
         time.sleep(tick)
