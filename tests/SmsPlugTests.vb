@@ -9,7 +9,8 @@ Public Class SmsPlugTests
         Directory.CreateDirectory(dir)
         File.WriteAllText(Path.Combine(dir, "users.txt"), "alice,pw,5" & vbLf)
         Dim outbox As String = Path.Combine(dir, "outbox.txt")
-        Dim server As Process = StandIns.Start("SmsService.exe", "127.0.0.2 8000 """ & Path.Combine(dir, "users.txt") & """ """ & outbox & """")
+        Dim args As String = "127.0.0.2 8000 """ & Path.Combine(dir, "users.txt") & """ """ & outbox & """"
+        Dim server As Process = StandIns.Start("SmsService.exe", args)
         Try
             Dim updates As New BlockingCollection(Of String)
             Dim sms As New SMSPlug()
@@ -22,6 +23,16 @@ Public Class SmsPlugTests
             sms.RequestBalance()
             Expect(updates, "|4", "|4")
             Assert.Equal("alice" & vbTab & "0400111222" & vbTab & "Race starts at 10" & vbLf, File.ReadAllText(outbox))
+
+            ' The service goes away; a message written meanwhile waits, and Connect, pressed once the
+            ' service is back (now answering in two segments), sends it.
+            StandIns.Stop(server)
+            sms.SendMessage("0400111222", "Race starts at 11")
+            Expect(updates, "Disconnected|")
+            server = StandIns.Start("SmsService.exe", args & " 300")
+            Assert.True(sms.ConnectButton())
+            Expect(updates, "Disconnected|", "Connected|", "|4", "|4")
+            Assert.Equal("alice" & vbTab & "0400111222" & vbTab & "Race starts at 11", File.ReadAllLines(outbox)(1))
             sms.Close()
             Expect(updates, "Disconnected|")
 
@@ -31,7 +42,7 @@ Public Class SmsPlugTests
             refused.ConnectButton()
             refused.SendMessage("0400111222", "not sent")
             Expect(updates, "Disconnected|", "Connected|", "Login Invalid|0", "Disconnected|")
-            Assert.Equal(1, File.ReadAllLines(outbox).Length)
+            Assert.Equal(2, File.ReadAllLines(outbox).Length)
         Finally
             StandIns.Stop(server)
             Directory.Delete(dir, True)

@@ -80,7 +80,7 @@ Public Class SMSPlug
     End Function
 
     Private Function ServerRun() As String
-        While MeRunning = True
+        While MeRunning = True And Threading.Thread.CurrentThread Is Thread
             Try
                 If _ServerNetworkStream IsNot Nothing Then
                     Dim ret As Object = ServerProcessStream()
@@ -101,6 +101,7 @@ Public Class SMSPlug
                                 Return "Failed to connect to server"
                             Case Else
                                 StatusUpdate.Invoke("Disconnected", "")
+                                MeRunning = False
                                 Return ConnectResult
                         End Select
                     Else
@@ -114,6 +115,8 @@ Public Class SMSPlug
                 Return (ex.Message)
             End Try
         End While
+        ' A thread that a new one has replaced leaves the connection to it.
+        If Threading.Thread.CurrentThread IsNot Thread Then Return "False"
         StatusUpdate.Invoke("Disconnected", "")
         _ServertcpClient.Close()
         _ServerNetworkStream = Nothing
@@ -122,6 +125,8 @@ Public Class SMSPlug
 
     Private Function ServerProcessStream()
         Try
+            ' A connection the server has closed is ready to read with nothing to read.
+            If _ServertcpClient.Client.Poll(0, SelectMode.SelectRead) And Not _ServerNetworkStream.DataAvailable Then Throw New IOException("The server closed the connection.")
             SyncLock _MessageQueLock
                 If _MessageQue.Count > 0 Then
                     Dim b() As Byte = {}
@@ -146,7 +151,8 @@ Public Class SMSPlug
                             Exit Do
                         End If
                         myReadBuffer = 0
-                        If _ServerNetworkStream.DataAvailable Then myReadBuffer = _ServerNetworkStream.ReadByte()
+                        ' An answer is read to its line end, which may come in a later segment.
+                        If _ServerNetworkStream.DataAvailable OrElse myData(numberOfBytesRead - 1) <> 10 Then myReadBuffer = _ServerNetworkStream.ReadByte()
                         If myReadBuffer = 0 Then
                             Exit Do
                         End If
@@ -194,6 +200,9 @@ Public Class SMSPlug
                 Threading.Thread.Sleep(1000)
             End If
         Catch ex As Exception
+            ' The connection is dropped, so that ServerRun connects again and sends the queue.
+            _ServertcpClient.Close()
+            _ServerNetworkStream = Nothing
             Return ex.Message
         End Try
         Return "No data to read."

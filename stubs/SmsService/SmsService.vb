@@ -4,8 +4,9 @@
 ' (lines "user,password,balance"); a wrong login is answered with the encrypted "False" and the
 ' connection closed. Number "0" with message "0" asks for the balance; any other request is "sent"
 ' by appending "user<TAB>number<TAB>message" to the outbox file and costs one credit. Both are
-' answered with the user's balance.
-' Usage: mono SmsService.exe ADDRESS PORT USERSFILE OUTBOXFILE
+' answered with the user's balance. Given PAUSE (milliseconds), each answer is written in two halves
+' that far apart, as a slow network may deliver it.
+' Usage: mono SmsService.exe ADDRESS PORT USERSFILE OUTBOXFILE [PAUSE]
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -16,12 +17,14 @@ Imports FenteTia
 Module SmsService
     Private Users As New Dictionary(Of String, String())
     Private Outbox As String
+    Private Pause As Integer = 0
 
     Sub Main(args() As String)
         For Each line As String In File.ReadAllLines(args(2))
             If line.Contains(",") Then Users(line.Split(","c)(0)) = line.Split(","c)
         Next
         Outbox = args(3)
+        If args.Length > 4 Then Pause = CInt(args(4))
         Dim listener As New TcpListener(IPAddress.Parse(args(0)), CInt(args(1)))
         listener.Start()
         Console.WriteLine("Listening")
@@ -74,7 +77,13 @@ Module SmsService
         End SyncLock
         Console.WriteLine("Request " & f(0) & " from " & f(1) & ": " & reply)
         Dim b() As Byte = Encoding.ASCII.GetBytes("$" & Encryption.Encrypt(reply, key) & vbCrLf)
-        stream.Write(b, 0, b.Length)
+        If Pause > 0 Then
+            stream.Write(b, 0, b.Length \ 2)
+            Thread.Sleep(Pause)
+            stream.Write(b, b.Length \ 2, b.Length - b.Length \ 2)
+        Else
+            stream.Write(b, 0, b.Length)
+        End If
         Return reply <> "False"
     End Function
 
