@@ -29,7 +29,7 @@ Public Class SmsPlugTests
             StandIns.Stop(server)
             sms.SendMessage("0400111222", "Race starts at 11")
             Expect(updates, "Disconnected|")
-            server = StandIns.Start("SmsService.exe", args & " 300")
+            server = StandIns.Start("SmsService.exe", args & " 1500")
             Assert.True(sms.ConnectButton())
             Expect(updates, "Disconnected|", "Connected|", "|4", "|4")
             Assert.Equal("alice" & vbTab & "0400111222" & vbTab & "Race starts at 11", File.ReadAllLines(outbox)(1))
@@ -44,7 +44,7 @@ Public Class SmsPlugTests
             Expect(updates, "Disconnected|", "Connected|", "Login Invalid|0", "Disconnected|")
             Assert.Equal(2, File.ReadAllLines(outbox).Length)
         Finally
-            StandIns.Stop(server)
+            If Not server.HasExited Then StandIns.Stop(server)
             Directory.Delete(dir, True)
         End Try
     End Sub
