@@ -140,8 +140,8 @@ Public Class FeedTests
     <Fact>
     Public Sub OrbitsConnectionReportsTheRaceAndStops()
         ' The first passing reaches the client in two pieces cut inside its $J record, the last one
-        ' cut at the $J record's line end.
-        StartServer("127.0.0.1", Race.Replace("pass 7 00:01:31", "split 20" & vbLf & "pass 7 00:01:31").Replace("pass 7 00:01:29", "split 36" & vbLf & "pass 7 00:01:29"))
+        ' cut at the $J record's line end. A name may hold "COMP" as $COMP records do.
+        StartServer("127.0.0.1", Race.Replace("Amy Jones", "Amy COMPTON").Replace("pass 7 00:01:31", "split 20" & vbLf & "pass 7 00:01:31").Replace("pass 7 00:01:29", "split 36" & vbLf & "pass 7 00:01:29"))
         Dim Got As New Dictionary(Of String, List(Of String))
         Dim Orbits As New OrbitsConnection
         For Each Pair In {("F", Orbits.FNotify), ("A", Orbits.CompetitorsNotify), ("B", Orbits.RunNameNotify), ("C", Orbits.ClassNotify),
@@ -171,7 +171,7 @@ Public Class FeedTests
         Assert.Contains("Test Raceway,2.500,", Got("E"))
         Assert.Contains("12,Formula Ford Race 1,", Got("B"))
         Assert.Equal({"1,Formula Ford,", "2,Sports Sedans,"}, Got("C"))
-        Assert.Equal({"7,7,1234567,John,Smith,,", "21,21,7654321,Amy,Jones,,"}, Got("A"))
+        Assert.Equal({"7,7,1234567,John,Smith,,", "21,21,7654321,Amy,COMPTON,,"}, Got("A"))
         Assert.Equal(1, Got("I").Count)
         Assert.Equal({"7,00:01:31.250,00:01:31.250,", "21,00:01:35.100,00:01:35.100,", "7,00:01:29.800,00:03:01.050,"}, Got("J"))
         Assert.Equal("1,7,2,00:03:01.050,", Got("G")(Got("G").Count - 2))

@@ -328,12 +328,12 @@ Public Class OrbitsConnection
 
     End Sub
     ''' <summary>
-    ''' Any line containing "COMP" anywhere is dropped before its record letter is checked. InStr is
+    ''' A $COMP line is dropped before its record letter is checked. InStr is
     ''' 1-based, so position 2 is the letter right after "$". The result is always True.
     ''' </summary>
     Private Function MessageManager(Message As String)
 
-        If Message.Contains("COMP") Then
+        If InStr(Message, "$COMP") = 1 Then
             Return True
         End If
 
