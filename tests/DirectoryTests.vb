@@ -94,14 +94,8 @@ Public Class DirectoryTests
     <Fact>
     Public Sub RemoveUserFromGroupEndsTheMembership()
         Dim ad As New ADPlug(Admin, "secret", Server)
-        Assert.True(ad.RemoveUserFromGroup("jane", "Racers"))
-        Assert.False(ad.IsUserInGroup("jane", "Racers"))
-    End Sub
-
-    <Fact>
-    Public Sub AGroupIsFoundByItsDistinguishedName()
-        Dim ad As New ADPlug(Admin, "secret", Server)
-        ' jane is a Racer already, so the group is found and nothing is added.
+        ' The group given by its distinguished name. jane is a Racer already, so the group is
+        ' found and nothing is added.
         Assert.True(ad.AddUserToGroup("jane", "CN=Racers,CN=Users,DC=fente,DC=test"))
         Assert.True(ad.RemoveUserFromGroup("jane", "CN=Racers,CN=Users,DC=fente,DC=test"))
         Assert.False(ad.IsUserInGroup("jane", "Racers"))

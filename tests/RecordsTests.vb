@@ -149,18 +149,19 @@ Public Class RecordsTests
 
     <Fact>
     Public Sub FastTimesAreAddedEditedAndDeletedInTheTrackFile()
-        Using Editor = OpenEditor("Brands.3.9.txt", "0,00:01:02.000,01-01-2020,GT,car 5," & vbLf & "10,00:20:00.000,01-01-2020,GT,car 5," & vbLf)
+        ' A blank line before the total time, and a new class that is the start of another.
+        Using Editor = OpenEditor("Brands.3.9.txt", "0,00:01:02.000,01-01-2020,GT,car 5," & vbLf & vbLf & "10,00:20:00.000,01-01-2020,GT,car 5," & vbLf)
             Assert.False(Editor.NewFastTimeToolStripMenuItem.Enabled)
             PickTrack(Editor, 0)
             Answering(AddressOf Editor.NewFastTimeToolStripMenuItem.PerformClick, Dialog(Of NewFastTime)(
                 Sub(d)
                     d.TimeTB.Text = "00:00:58.250"
                     d.DateTB.Text = "02-02-2021"
-                    d.ClassTB.Text = "F1"
-                    d.CommentTB.Text = "car 7"
+                    d.ClassTB.Text = "G"
+                    d.CommentTB.Text = "car 7, Smith"
                     d.SaveBTN.PerformClick()
                 End Sub))
-            Assert.Equal({"0,00:01:02.000,01-01-2020,GT,car 5,", "0,00:00:58.250,02-02-2021,F1,car 7,", "10,00:20:00.000,01-01-2020,GT,car 5,"}, Lines("Brands.3.9.txt"))
+            Assert.Equal({"0,00:01:02.000,01-01-2020,GT,car 5,", "0,00:00:58.250,02-02-2021,G,car 7; Smith,", "10,00:20:00.000,01-01-2020,GT,car 5,"}, Lines("Brands.3.9.txt"))
             Answering(Sub() RightClick(Editor, Editor.TimeList, 0, 1), Dialog(Of NewFastTime)(
                 Sub(d)
                     d.TimeTB.Text = "00:01:01.500"
@@ -357,22 +358,6 @@ Public Class RecordsTests
             PickTrack(Editor, 0)
             Answering(AddressOf Editor.FromServerToolStripMenuItem1.PerformClick, Dialog(Of RecordsFromServer)(Sub(d) d.Close()))
             Assert.False(Editor.NewTotalTimeToolStripMenuItem.Enabled)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub NewFastTimeKeepsOtherClassesTheRecordsPastABlankLineAndWholeComments()
-        Using Editor = OpenEditor("Brands.3.9.txt", "0,00:01:02.000,01-01-2020,GT3,car 5," & vbLf & vbLf & "10,00:20:00.000,01-01-2020,GT3,car 5," & vbLf)
-            PickTrack(Editor, 0)
-            Answering(AddressOf Editor.NewFastTimeToolStripMenuItem.PerformClick, Dialog(Of NewFastTime)(
-                Sub(d)
-                    d.TimeTB.Text = "00:01:05.000"
-                    d.DateTB.Text = "02-02-2021"
-                    d.ClassTB.Text = "GT"
-                    d.CommentTB.Text = "car 7, Smith"
-                    d.SaveBTN.PerformClick()
-                End Sub))
-            Assert.Equal({"0,00:01:02.000,01-01-2020,GT3,car 5,", "0,00:01:05.000,02-02-2021,GT,car 7; Smith,", "10,00:20:00.000,01-01-2020,GT3,car 5,"}, Lines("Brands.3.9.txt"))
         End Using
     End Sub
 
