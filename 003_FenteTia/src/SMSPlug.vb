@@ -126,7 +126,7 @@ Public Class SMSPlug
     Private Function ServerProcessStream()
         Try
             ' A connection the server has closed is ready to read with nothing to read.
-            If _ServertcpClient.Client.Poll(0, SelectMode.SelectRead) And Not _ServerNetworkStream.DataAvailable Then Throw New IOException("The server closed the connection.")
+            If Not OTSNetwork.IsConnected(_ServertcpClient) Then Throw New IOException("The server closed the connection.")
             SyncLock _MessageQueLock
                 If _MessageQue.Count > 0 Then
                     Dim b() As Byte = {}
