@@ -32,18 +32,18 @@ Public Module OTSTime
     Public Function DatesToLaptime(ByVal FirstPassing As Date, ByVal SecondPassing As Date) As String
         Try
             ' Date subtraction ignores Kind, so both passings must come from the same clock.
-            Dim timeout As TimeSpan = SecondPassing - FirstPassing
+            Dim lapTime As TimeSpan = SecondPassing - FirstPassing
             Dim result = ""
-            If timeout.Minutes < 10 Then result += "0" + timeout.Minutes.ToString Else result += timeout.Minutes.ToString
+            If lapTime.Minutes < 10 Then result += "0" + lapTime.Minutes.ToString Else result += lapTime.Minutes.ToString
             result += ":"
-            If timeout.Seconds < 10 Then result += "0" + timeout.Seconds.ToString Else result += timeout.Seconds.ToString
+            If lapTime.Seconds < 10 Then result += "0" + lapTime.Seconds.ToString Else result += lapTime.Seconds.ToString
             result += "."
-            If timeout.Milliseconds < 10 Then
-                result += "00" + timeout.Milliseconds.ToString
-            ElseIf timeout.Milliseconds < 100 Then
-                result += "0" + timeout.Milliseconds.ToString
+            If lapTime.Milliseconds < 10 Then
+                result += "00" + lapTime.Milliseconds.ToString
+            ElseIf lapTime.Milliseconds < 100 Then
+                result += "0" + lapTime.Milliseconds.ToString
             Else
-                result += timeout.Milliseconds.ToString
+                result += lapTime.Milliseconds.ToString
             End If
             Return result
         Catch ex As Exception
