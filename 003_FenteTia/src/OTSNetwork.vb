@@ -24,8 +24,8 @@ Public Module OTSNetwork
     Public Function Network_MyIPv4() As Net.IPAddress
         Try
             Dim addresses = Net.Dns.GetHostAddresses(Net.Dns.GetHostName())
-            Dim Default0 As Net.IPAddress = Nothing
-            Dim Default1 As Net.IPAddress = Nothing
+            Dim otherAddress As Net.IPAddress = Nothing
+            Dim linkLocalAddress As Net.IPAddress = Nothing
 
             For Each ip In addresses
                 If ip.AddressFamily = Net.Sockets.AddressFamily.InterNetwork Then ' IPv4 only
@@ -34,15 +34,15 @@ Public Module OTSNetwork
                     ' Link-local 169.254.x addresses are kept only as a last resort. Among the
                     ' others, the last one seen is used.
                     If ip.ToString.Contains("169.254.") Then
-                        Default1 = ip
+                        linkLocalAddress = ip
                     Else
-                        Default0 = ip
+                        otherAddress = ip
                     End If
                 End If
             Next
-            If Default0 IsNot Nothing Then Return Default0
+            If otherAddress IsNot Nothing Then Return otherAddress
             ' Nothing when no address passed the filter.
-            Return Default1
+            Return linkLocalAddress
         Catch ex As Exception
             Return Nothing
         End Try
