@@ -6,21 +6,21 @@ Public Module OTSOpenFile
     ''' </summary>
     Public Function OpenTextFile(ByVal Title As String)
         Try
-            Dim test As OpenFileDialog = New OpenFileDialog()
+            Dim dialog As OpenFileDialog = New OpenFileDialog()
 
             ' Preset to empty so that a cancelled dialog can be detected below.
-            test.FileName = ""
-            test.Filter = "Text File (*.txt)|*.txt"
-            test.Title = Title
-            test.DefaultExt = "txt"
-            test.InitialDirectory = Environment.ExpandEnvironmentVariables("%Userprofile%/Desktop/")
-            test.ShowDialog()
+            dialog.FileName = ""
+            dialog.Filter = "Text File (*.txt)|*.txt"
+            dialog.Title = Title
+            dialog.DefaultExt = "txt"
+            dialog.InitialDirectory = Environment.ExpandEnvironmentVariables("%Userprofile%/Desktop/")
+            dialog.ShowDialog()
 
-            If (test.FileName = "") Then
+            If (dialog.FileName = "") Then
 
                 Return Nothing
             End If
-            Return test.FileName
+            Return dialog.FileName
         Catch ex As Exception
             Return Nothing
         End Try
@@ -51,89 +51,89 @@ Public Module OTSOpenFile
                     ' whole import returns Nothing.
                     words = reader.ReadLine().Replace("""", "").Split(ControlChars.Tab)
 
-                    Dim Comps As New CompetitorsList
-                    Dim DoIcontinue As Boolean = True
+                    Dim competitor As New CompetitorsList
+                    Dim keepRow As Boolean = True
 
                     ' A row whose first field is exactly 'No' is treated as the header and
                     ' skipped.
                     If words(0) <> "No" Then 'A Header line
                         If words(0) <> "" Then
-                            Comps.Number = words(0)
+                            competitor.Number = words(0)
                         Else
-                            DoIcontinue = False
+                            keepRow = False
                         End If
 
                         If words(1) <> "" Then
-                            Comps.CarClass = words(1)
+                            competitor.CarClass = words(1)
                         End If
 
                         If words(2) <> "" Then
-                            Comps.FirstName = words(2)
+                            competitor.FirstName = words(2)
                         End If
 
                         If words(3) <> "" Then
-                            Comps.LastName = words(3)
+                            competitor.LastName = words(3)
                         End If
 
                         If words(4) <> "" Then
-                            Comps.CarReg = words(4)
+                            competitor.CarReg = words(4)
                         End If
 
                         If words(5) <> "" Then
-                            Comps.DriverReg = words(5)
+                            competitor.DriverReg = words(5)
                         End If
 
                         ' TryParse leaves 0 on failure, so a blank or non-numeric transponder
                         ' counts as none.
                         Dim result1 As UInteger
                         If UInteger.TryParse(words(6), result1) Then
-                            Comps.TransponderID1 = result1
+                            competitor.TransponderID1 = result1
                         End If
 
                         Dim result2 As UInteger
                         If UInteger.TryParse(words(7), result2) Then
-                            Comps.TransponderID2 = result2
+                            competitor.TransponderID2 = result2
                         End If
 
                         ' A row is kept only if it has a number and at least one transponder; e.g.
                         ' transponders '' and '1234' keep it.
-                        If result1 = 0 And result2 = 0 Then DoIcontinue = False
+                        If result1 = 0 And result2 = 0 Then keepRow = False
 
                         ' The object is added before fields 8 to 15 are filled. The list holds a
                         ' reference to it, so those fields still reach the entry.
-                        If DoIcontinue Then
-                            list.Add(Comps)
+                        If keepRow Then
+                            list.Add(competitor)
                         End If
 
                         If words(8) <> "" Then
-                            Comps.State = words(8)
+                            competitor.State = words(8)
                         End If
 
                         If words(9) <> "" Then
-                            Comps.Sponsor = words(9)
+                            competitor.Sponsor = words(9)
                         End If
 
                         If words(10) <> "" Then
-                            Comps.Make = words(10)
+                            competitor.Make = words(10)
                         End If
 
                         If words(11) <> "" Then
-                            Comps.Hometown = words(11)
+                            competitor.Hometown = words(11)
                         End If
 
                         If words(12) <> "" Then
-                            Comps.Club = words(12)
+                            competitor.Club = words(12)
                         End If
 
                         If words(13) <> "" Then
-                            Comps.ModelEngine = words(13)
+                            competitor.ModelEngine = words(13)
                         End If
 
                         If words(14) <> "" Then
-                            Comps.Tires = words(14)
+                            competitor.Tires = words(14)
                         End If
                         If words(15) <> "" Then
-                            Comps.Email = words(15)
+                            competitor.Email = words(15)
                         End If
 
 
