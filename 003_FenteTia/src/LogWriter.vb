@@ -74,8 +74,7 @@ Public Class LogWriter
 
     Public Function WriteEx(ByVal Ex As Exception, ByVal EventType As EventLogEntryType) As Boolean
         ' Only the stack trace is logged, not the exception message or type, always with ID 99.
-        Dim OutputString = Ex.StackTrace
-        Return Output(OutputString, EventType, 99, "")
+        Return Output(Ex.StackTrace, EventType, 99, "")
     End Function
 
     Public Function WriteOut(ByVal Message As String, ByVal EventType As EventLogEntryType, ByVal EventID As Integer, ByVal RawData As String) As Boolean
