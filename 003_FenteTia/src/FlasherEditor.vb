@@ -253,13 +253,13 @@ Public Class FlasherEditor
         ' This holds up to 21 entries. Entries that are missing or unparsable stay 0 and are
         ' raised to each control's Minimum below.
         Dim extrasinteger(20) As Integer
-        Dim loop1 As Integer = 0
+        Dim index As Integer = 0
         For Each element In arrayExtras
-            Integer.TryParse(arrayExtras(loop1), extrasinteger(loop1))
-            If extrasinteger(loop1) < 0 Then extrasinteger(loop1) = 1
+            Integer.TryParse(arrayExtras(index), extrasinteger(index))
+            If extrasinteger(index) < 0 Then extrasinteger(index) = 1
             ' &H64 is 100, so any value above 1000 is read as 100.
-            If extrasinteger(loop1) > 1000 Then extrasinteger(loop1) = &H64
-            loop1 += 1
+            If extrasinteger(index) > 1000 Then extrasinteger(index) = &H64
+            index += 1
         Next
 
         'Greens
@@ -367,7 +367,7 @@ Public Class FlasherEditor
 
     Private Sub ApplyBTN_Click(sender As Object, e As EventArgs) Handles ApplyBTN.Click
         Dim BytesSent As Integer
-        Dim sender2 As New UdpClient
+        Dim udpClient As New UdpClient
         Dim sendBytes() As [Byte] = New [Byte](-1) {}
         Dim StringtoSend As String = Nothing
         ' The 20 pattern values use the same order as the Extras parsing in FlasherEditor_Load.
@@ -417,17 +417,17 @@ Public Class FlasherEditor
                 '--Define Port
                 Dim Port As Integer = 11000
                 'Connects to the UDP interface to create a clean pathway for the messages to be sent to the IP address and port listed
-                sender2.Connect(hostAddress, Port)
+                udpClient.Connect(hostAddress, Port)
                 'Encodes the string into UDP compatible format
                 sendBytes = Encoding.ASCII.GetBytes(StringtoSend)
                 'Sends the data
-                BytesSent = sender2.Send(sendBytes, sendBytes.Length)
+                BytesSent = udpClient.Send(sendBytes, sendBytes.Length)
                 Console.WriteLine("No of bytes send " & BytesSent)
                 Console.WriteLine(Encoding.ASCII.GetString(sendBytes))
             Catch ex As Exception
                 Console.WriteLine(ex.Message)
                 MessageBox.Show(ex.Message)
-                sender2.Close()
+                udpClient.Close()
                 Return
             End Try
 
@@ -444,7 +444,7 @@ Public Class FlasherEditor
             CloseForm_Click()
         End If
         ' A rejected MAC leaves the editor open for the part to be corrected.
-        sender2.Close()
+        udpClient.Close()
     End Sub
 
 
