@@ -257,8 +257,8 @@ Public Class FlasherEditor
         For Each element In arrayExtras
             Integer.TryParse(arrayExtras(index), extrasinteger(index))
             If extrasinteger(index) < 0 Then extrasinteger(index) = 1
-            ' &H64 is 100, so any value above 1000 is read as 100.
-            If extrasinteger(index) > 1000 Then extrasinteger(index) = &H64
+            ' Any value above 1000 is read as 100.
+            If extrasinteger(index) > 1000 Then extrasinteger(index) = 100
             index += 1
         Next
 
