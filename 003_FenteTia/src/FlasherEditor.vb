@@ -465,9 +465,8 @@ Public Class FlasherEditor
         If String.IsNullOrEmpty(value) Then value = "0"
 
         Dim result As Integer
-        Dim success As Boolean = Integer.TryParse(value, result)
 
-        If success Then
+        If Integer.TryParse(value, result) Then
             Try
                 result = Convert.ToInt32(value)
             Catch ex As FormatException
