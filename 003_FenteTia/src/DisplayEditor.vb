@@ -37,12 +37,12 @@ Public Class DisplayEditor
         VersionValue.ReadOnly = True
         DisplayLabel.Text = Display
         VersionValue.Text = Version
-        Dim s1() As String = Split(VersionValue.Text, ".")
-        Dim s2() As String = Split(SWL.GetMinDisplayVersion, ".")
+        Dim versionParts() As String = Split(VersionValue.Text, ".")
+        Dim minimumParts() As String = Split(SWL.GetMinDisplayVersion, ".")
         ' Only major and minor are compared. For example, "2.3" against a minimum of "2.5" fails,
         ' turning the box red and locking the Aux lists. Both strings need at least two numeric
         ' dot-separated parts.
-        If CInt(s1(0)) < CInt(s2(0)) Or (CInt(s1(0)) = CInt(s2(0)) And CInt(s1(1)) < CInt(s2(1))) Then
+        If CInt(versionParts(0)) < CInt(minimumParts(0)) Or (CInt(versionParts(0)) = CInt(minimumParts(0)) And CInt(versionParts(1)) < CInt(minimumParts(1))) Then
             VersionValue.BackColor = Color.Red
             Aux1Selection.Enabled = False
             Aux2Selection.Enabled = False
@@ -83,8 +83,8 @@ Public Class DisplayEditor
         Dim CapCount As Integer = 0
         ' Capabilities is a dash-separated list of codes. Unknown codes are skipped. A code like
         ' "8D" has the D trimmed from both ends and shows as "8 Digits".
-        Dim cs() As String = Split(Capabilities, "-")
-        For Each item In cs
+        Dim codes() As String = Split(Capabilities, "-")
+        For Each item In codes
             If item = "LC" Then
                 Caps.Items.Add("Lap Counter")
             ElseIf item = "MC" Then
@@ -205,10 +205,10 @@ Public Class DisplayEditor
                 ' The packet goes to the address the board had when the dialog opened, not to the
                 ' edited boxes. The new address only travels inside the payload. A send error is
                 ' shown and the dialog stays open.
-                Dim ipADDRESS As IPAddress = IPAddress.Parse(IPAddr)
+                Dim hostAddress As IPAddress = IPAddress.Parse(IPAddr)
                 Dim port As Integer = 11000
 
-                udpClient.Connect(ipADDRESS, port)
+                udpClient.Connect(hostAddress, port)
 
                 sendBuff = Encoding.ASCII.GetBytes(sendMsg)
 
