@@ -276,7 +276,7 @@ Public Class Updater
         NewerLB.Refresh()
     End Sub
 
-    Private Sub _Downloader_AmountDownloadedChanged(ByVal iNewProgress As Long) Handles Me.AmountDownloadedChanged
+    Private Sub Updater_AmountDownloadedChanged(ByVal iNewProgress As Long) Handles Me.AmountDownloadedChanged
         DownloadPB.Value = Convert.ToInt32(Math.Max(iNewProgress, 0))
         UpdatingPB.Refresh()
     End Sub
@@ -374,17 +374,17 @@ Public Class Updater
     End Function
 
     Dim filesize As Long
-    Private Sub _Downloader_FileDownloadSizeObtained(ByVal iFileSize As Long) Handles Me.FileDownloadSizeObtained
+    Private Sub Updater_FileDownloadSizeObtained(ByVal iFileSize As Long) Handles Me.FileDownloadSizeObtained
         DownloadPB.Value = 0
         DownloadPB.Maximum = Convert.ToInt32(Math.Max(iFileSize, 0))
         filesize = Convert.ToInt32(iFileSize)
     End Sub
 
-    Private Sub _Downloader_FileDownloadComplete() Handles Me.FileDownloadComplete
+    Private Sub Updater_FileDownloadComplete() Handles Me.FileDownloadComplete
         DownloadPB.Value = DownloadPB.Maximum
     End Sub
 
-    Private Sub _Downloader_FileDownloadFailed(ByVal ex As System.Exception) Handles Me.FileDownloadFailed
+    Private Sub Updater_FileDownloadFailed(ByVal ex As System.Exception) Handles Me.FileDownloadFailed
         MsgBox("Error." & vbCrLf & vbCrLf & ex.Message)
     End Sub
 
