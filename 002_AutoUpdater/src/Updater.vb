@@ -69,9 +69,9 @@ Public Class Updater
             SoftwareLB.Text = "Software: " & _ProcessToKill
             CurrentLB.Text = "Current Version: " & _CurrentVersion
             If My.Computer.FileSystem.FileExists(_settingsdirectory & "\update.ini") Then
-                Dim _IniFile2 As New INI(_settingsdirectory & "\update.ini")
+                Dim _SettingsIni As New INI(_settingsdirectory & "\update.ini")
 
-                Dim _NotificationsString As String = _IniFile2.GetString("Settings", "Notifications", Nothing)
+                Dim _NotificationsString As String = _SettingsIni.GetString("Settings", "Notifications", Nothing)
                 If _NotificationsString IsNot Nothing Then
                     If _NotificationsString = "False" Then
                         NotificationsCB.Checked = False
@@ -80,7 +80,7 @@ Public Class Updater
                     End If
                 End If
 
-                Dim _UseBetaString As String = _IniFile2.GetString("Settings", "UseBeta", Nothing)
+                Dim _UseBetaString As String = _SettingsIni.GetString("Settings", "UseBeta", Nothing)
                 If _UseBetaString IsNot Nothing Then
                     If _UseBetaString = "False" Then
                         UseBetaCB.Checked = False
@@ -217,13 +217,13 @@ Public Class Updater
     End Sub
 
     Private Sub NotificationsCB_CheckedChanged(sender As Object, e As EventArgs) Handles NotificationsCB.CheckedChanged
-        Dim _IniFile2 As New INI(_settingsdirectory & "\update.ini")
-        _IniFile2.WriteString("Settings", "Notifications", NotificationsCB.Checked)
+        Dim _SettingsIni As New INI(_settingsdirectory & "\update.ini")
+        _SettingsIni.WriteString("Settings", "Notifications", NotificationsCB.Checked)
     End Sub
 
     Private Sub UseBetaCB_CheckedChanged(sender As Object, e As EventArgs) Handles UseBetaCB.CheckedChanged
-        Dim _IniFile2 As New INI(_settingsdirectory & "\update.ini")
-        _IniFile2.WriteString("Settings", "UseBeta", UseBetaCB.Checked)
+        Dim _SettingsIni As New INI(_settingsdirectory & "\update.ini")
+        _SettingsIni.WriteString("Settings", "UseBeta", UseBetaCB.Checked)
     End Sub
 
     Private Sub InstallBTN_Click(sender As Object, e As EventArgs) Handles InstallBTN.Click
