@@ -377,7 +377,7 @@ Public Class Updater
     Private Sub Updater_FileDownloadSizeObtained(ByVal iFileSize As Long) Handles Me.FileDownloadSizeObtained
         DownloadPB.Value = 0
         DownloadPB.Maximum = Convert.ToInt32(Math.Max(iFileSize, 0))
-        filesize = Convert.ToInt32(iFileSize)
+        filesize = iFileSize
     End Sub
 
     Private Sub Updater_FileDownloadComplete() Handles Me.FileDownloadComplete
