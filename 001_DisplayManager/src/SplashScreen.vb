@@ -44,41 +44,41 @@ Public Class SplashScreen
         CenterForm(Me, Nothing)
 
         ' Check to see if any updates are ready to install.
-        Dim UpdateCheck As String = Registration._FileLocation
-        If Not Directory.Exists(UpdateCheck) Then
-            Directory.CreateDirectory(UpdateCheck)
+        Dim UpdaterFolder As String = Registration._FileLocation
+        If Not Directory.Exists(UpdaterFolder) Then
+            Directory.CreateDirectory(UpdaterFolder)
         End If
-        If My.Computer.FileSystem.DirectoryExists(UpdateCheck) Then
-            Dim WriteUpdate As New INI(UpdateCheck & "\update.ini")
+        If My.Computer.FileSystem.DirectoryExists(UpdaterFolder) Then
+            Dim WriteUpdate As New INI(UpdaterFolder & "\update.ini")
             WriteUpdate.WriteString("Updates", "AppDir", DirectoryLocation)
             WriteUpdate.WriteString("Updates", "Process", Registration._SoftwareName)
         End If
 
         ' Check to see if the new autoupdater.exe file exists in this package, if it does then load and check the version to the latest one on the computer.
         If My.Computer.FileSystem.FileExists(DirectoryLocation & "\AutoUpdater.exe") Then
-            Dim readFirst As Boolean = False
-            If My.Computer.FileSystem.FileExists(UpdateCheck & "\AutoUpdater.exe") Then
-                Dim info2 = FileVersionInfo.GetVersionInfo(DirectoryLocation & "\AutoUpdater.exe")
-                Dim BuildVersion2 As String = Version.Parse(info2.FileVersion).ToString
-                Dim info3 = FileVersionInfo.GetVersionInfo(UpdateCheck & "\AutoUpdater.exe")
-                Dim BuildVersion3 As String = Version.Parse(info3.FileVersion).ToString
-                If BuildVersion2 <> BuildVersion3 Then
-                    readFirst = True
+            Dim copyUpdater As Boolean = False
+            If My.Computer.FileSystem.FileExists(UpdaterFolder & "\AutoUpdater.exe") Then
+                Dim packagedInfo = FileVersionInfo.GetVersionInfo(DirectoryLocation & "\AutoUpdater.exe")
+                Dim PackagedVersion As String = Version.Parse(packagedInfo.FileVersion).ToString
+                Dim installedInfo = FileVersionInfo.GetVersionInfo(UpdaterFolder & "\AutoUpdater.exe")
+                Dim InstalledVersion As String = Version.Parse(installedInfo.FileVersion).ToString
+                If PackagedVersion <> InstalledVersion Then
+                    copyUpdater = True
                 End If
             Else
-                readFirst = True
+                copyUpdater = True
             End If
-            If readFirst Then
+            If copyUpdater Then
                 ' The running updater is stopped first, because Windows will not let its
                 ' executable be deleted or replaced while it is in use.
                 CommonUses.KillProcess("AutoUpdater")
                 ' CopyFile without the overwrite flag throws if the target exists, so each file is
                 ' deleted before it is copied.
-                If My.Computer.FileSystem.FileExists(UpdateCheck & "\AutoUpdater.exe") Then My.Computer.FileSystem.DeleteFile(UpdateCheck & "\AutoUpdater.exe")
-                My.Computer.FileSystem.CopyFile(DirectoryLocation & "\AutoUpdater.exe", UpdateCheck & "\AutoUpdater.exe")
-                If My.Computer.FileSystem.FileExists(UpdateCheck & "\Ionic.Utils.Zip.dll") Then My.Computer.FileSystem.DeleteFile(UpdateCheck & "\Ionic.Utils.Zip.dll")
+                If My.Computer.FileSystem.FileExists(UpdaterFolder & "\AutoUpdater.exe") Then My.Computer.FileSystem.DeleteFile(UpdaterFolder & "\AutoUpdater.exe")
+                My.Computer.FileSystem.CopyFile(DirectoryLocation & "\AutoUpdater.exe", UpdaterFolder & "\AutoUpdater.exe")
+                If My.Computer.FileSystem.FileExists(UpdaterFolder & "\Ionic.Utils.Zip.dll") Then My.Computer.FileSystem.DeleteFile(UpdaterFolder & "\Ionic.Utils.Zip.dll")
                 ' The zip library is only refreshed together with the updater, never on its own.
-                My.Computer.FileSystem.CopyFile(DirectoryLocation & "\Ionic.Utils.Zip.dll", UpdateCheck & "\Ionic.Utils.Zip.dll")
+                My.Computer.FileSystem.CopyFile(DirectoryLocation & "\Ionic.Utils.Zip.dll", UpdaterFolder & "\Ionic.Utils.Zip.dll")
             End If
         End If
 
