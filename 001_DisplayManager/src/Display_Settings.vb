@@ -79,11 +79,10 @@ Public Class Display_Settings
 
         ' Color.ToString gives "Color [Red]"; stripping the wrapper leaves "Red", the name shown
         ' in the list.
-        Dim tempStr0 As String = Replace(instring, "Color [", "")
-        Dim tempStr As String = Replace(tempStr0, "]", "")
+        Dim colourName As String = Replace(Replace(instring, "Color [", ""), "]", "")
         ' FindString matches by prefix; when no item starts with the text it returns -1 and
         ' nothing is selected.
-        combo.SelectedIndex = combo.FindString(tempStr)
+        combo.SelectedIndex = combo.FindString(colourName)
 
     End Sub
 
