@@ -12,7 +12,7 @@ Public Class OfflineActivation
     ''' <summary>
     ''' Every keypress is swallowed, so the key can be selected and copied but not edited.
     ''' </summary>
-    Private Sub ActivationKeyTB_TextChanged(sender As Object, e As KeyPressEventArgs) Handles ActivationKeyTB.KeyPress
+    Private Sub ActivationKeyTB_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ActivationKeyTB.KeyPress
         e.Handled = True
     End Sub
 
