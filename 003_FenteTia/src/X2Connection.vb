@@ -1071,11 +1071,11 @@ Partial Public Class X2Connection
                     Return _mta.SystemSetupContainer.CurrentSystemSetup.GetSport
                 End If
             Catch ex As Exception
-                Return CInt(0)
+                Return 0
             End Try
 
         End SyncLock
-        Return CInt(0)
+        Return 0
     End Function
 
 #End Region
