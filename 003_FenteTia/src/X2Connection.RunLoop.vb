@@ -99,13 +99,13 @@ Partial Public Class X2Connection
                 ' adding while these are sent.
                 Dim Whites As List(Of RfTransponder) = WhiteFlagList
                 WhiteFlagList = New List(Of RfTransponder)
-                For Each Dog As RfTransponder In Whites
-                    ForceAFlag("White ", Dog)
+                For Each Transponder As RfTransponder In Whites
+                    ForceAFlag("White ", Transponder)
                 Next
                 Dim Finishes As List(Of RfTransponder) = FinishFlagList
                 FinishFlagList = New List(Of RfTransponder)
-                For Each Dog As RfTransponder In Finishes
-                    ForceAFlag("Finish", Dog)
+                For Each Transponder As RfTransponder In Finishes
+                    ForceAFlag("Finish", Transponder)
                 Next
                 LocalEventData.CommitChanges()
             Catch ex As Exception

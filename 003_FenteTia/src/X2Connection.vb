@@ -464,13 +464,13 @@ Partial Public Class X2Connection
             End If
             Try
                 Dim Counter As Int32 = 0
-                Dim Dogs As Int32 = 0
-                For Each Dog As RfTransponder In _mta.RfTransponderContainer.All
-                    If (Dog.ID = UInt32.MaxValue Or True) And Dog.GetStatus() = RFTRANSPONDERSTATUS.RFTRANSPONDERSTATUS_ACTIVE Then
-                        Call SendFlag(LocalEventData, Dog, SelectedFlag)
+                Dim Transponders As Int32 = 0
+                For Each Transponder As RfTransponder In _mta.RfTransponderContainer.All
+                    If (Transponder.ID = UInt32.MaxValue Or True) And Transponder.GetStatus() = RFTRANSPONDERSTATUS.RFTRANSPONDERSTATUS_ACTIVE Then
+                        Call SendFlag(LocalEventData, Transponder, SelectedFlag)
                         Counter += 1
                     End If
-                    Dogs += 1
+                    Transponders += 1
                 Next
             Catch ex As Exception
                 SendError(ex, EventLogEntryType.Error)
@@ -501,13 +501,13 @@ Partial Public Class X2Connection
             End If
             Try
                 Dim Counter As Int32 = 0
-                Dim Dogs As Int32 = 0
-                For Each Dog As RfTransponder In _mta.RfTransponderContainer.All
-                    If Dog.GetStatus() = RFTRANSPONDERSTATUS.RFTRANSPONDERSTATUS_ACTIVE Then
-                        Call SendFlag(LocalEventData, Dog, SelectedFlag)
+                Dim Transponders As Int32 = 0
+                For Each Transponder As RfTransponder In _mta.RfTransponderContainer.All
+                    If Transponder.GetStatus() = RFTRANSPONDERSTATUS.RFTRANSPONDERSTATUS_ACTIVE Then
+                        Call SendFlag(LocalEventData, Transponder, SelectedFlag)
                         Counter += 1
                     End If
-                    Dogs += 1
+                    Transponders += 1
                 Next
             Catch ex As Exception
                 SendError(ex, EventLogEntryType.Error)
@@ -599,16 +599,16 @@ Partial Public Class X2Connection
     ''' </summary>
     Public Sub SingleCarFlagQueue(ByVal _Laps As String, ByVal Trans As String, ByVal flag As String)
         If OTLBSingleCar And WhiteCK And _Laps = WhiteFlagLaps.ToString Then
-            For Each Dog As RfTransponder In _mta.RfTransponderContainer.All
-                If Dog.GetStatus() = RFTRANSPONDERSTATUS.RFTRANSPONDERSTATUS_ACTIVE And Dog.ID.ToString = Trans Then
+            For Each Transponder As RfTransponder In _mta.RfTransponderContainer.All
+                If Transponder.GetStatus() = RFTRANSPONDERSTATUS.RFTRANSPONDERSTATUS_ACTIVE And Transponder.ID.ToString = Trans Then
                     ' Nothing prevents duplicates: each matching call adds the transponder again.
-                    WhiteFlagList.Add(Dog)
+                    WhiteFlagList.Add(Transponder)
                 End If
             Next
         ElseIf OTLBSingleCar And FinishCK And (_Laps = "0" And flag = "Green " Or _Laps = "9999" And flag = "Finish") Then
-            For Each Dog As RfTransponder In _mta.RfTransponderContainer.All
-                If Dog.GetStatus() = RFTRANSPONDERSTATUS.RFTRANSPONDERSTATUS_ACTIVE And Dog.ID.ToString = Trans Then
-                    FinishFlagList.Add(Dog)
+            For Each Transponder As RfTransponder In _mta.RfTransponderContainer.All
+                If Transponder.GetStatus() = RFTRANSPONDERSTATUS.RFTRANSPONDERSTATUS_ACTIVE And Transponder.ID.ToString = Trans Then
+                    FinishFlagList.Add(Transponder)
                 End If
             Next
         End If
@@ -749,14 +749,14 @@ Partial Public Class X2Connection
     ''' Only online terminals whose ID matches get the output change. Each one receives the same
     ''' &amp;HFF selection set all High or all Low.
     ''' </summary>
-    Private Sub SendAllOutputs(ByVal mta As Objects.MTA, ByVal ID As Integer, ByVal Bool As Boolean)
-        Dim Temp As Byte = &HFF
+    Private Sub SendAllOutputs(ByVal mta As Objects.MTA, ByVal ID As Integer, ByVal OutputOn As Boolean)
+        Dim AllOutputs As Byte = &HFF
         For Each IOT As IOTerminal In mta.IOTerminalContainer.All
             If IOT.IsOnline = True And IOT.ID = ID Then
-                If Bool Then
-                    mta.IOTerminalContainer.SetIOTerminalOutputState(IOT, Temp, IO_OUTPUT_STATE.High)
+                If OutputOn Then
+                    mta.IOTerminalContainer.SetIOTerminalOutputState(IOT, AllOutputs, IO_OUTPUT_STATE.High)
                 Else
-                    mta.IOTerminalContainer.SetIOTerminalOutputState(IOT, Temp, IO_OUTPUT_STATE.Low)
+                    mta.IOTerminalContainer.SetIOTerminalOutputState(IOT, AllOutputs, IO_OUTPUT_STATE.Low)
                 End If
             End If
         Next
@@ -966,8 +966,8 @@ Partial Public Class X2Connection
     End Function
     Public Function GetLoopList() As List(Of [Loop])
         Dim TempList As New List(Of Objects.Loop)
-        For Each Dev In _mta.LoopContainer.All
-            TempList.Add(Dev)
+        For Each Lp In _mta.LoopContainer.All
+            TempList.Add(Lp)
         Next
         If TempList.Count > 0 Then
             Return TempList
@@ -977,8 +977,8 @@ Partial Public Class X2Connection
     End Function
     Public Function GetIOList() As List(Of IOTerminal)
         Dim TempList As New List(Of Objects.IOTerminal)
-        For Each Dev In _mta.IOTerminalContainer.All
-            TempList.Add(Dev)
+        For Each IOT In _mta.IOTerminalContainer.All
+            TempList.Add(IOT)
         Next
         If TempList.Count > 0 Then
             Return TempList
