@@ -84,16 +84,16 @@ Public Class ADPlug
             Return False
         Else
             Dim entry As DirectoryEntry = GetDirectoryEntry()
-            Dim ours As DirectorySearcher = New DirectorySearcher With {
+            Dim searcher As DirectorySearcher = New DirectorySearcher With {
             .SearchRoot = entry,
             .Filter = String.Format("(&(SAMAccountName={0}))", EscapeLdapFilterValue(Username))
             }
-            With ours
+            With searcher
                 .PropertiesToLoad.Add("SAMAccountName")
                 .PropertiesToLoad.Add("memberof")
             End With
             Try
-                Dim Res As SearchResult = ours.FindOne()
+                Dim Res As SearchResult = searcher.FindOne()
                 If Res Is Nothing Then
                     Return False
                 Else
@@ -116,17 +116,17 @@ Public Class ADPlug
             Return False
         Else
             Dim entry As DirectoryEntry = GetDirectoryEntry()
-            Dim ours As DirectorySearcher = New DirectorySearcher With {
+            Dim searcher As DirectorySearcher = New DirectorySearcher With {
             .SearchRoot = entry,
             .Filter = String.Format("(&(SAMAccountName={0}))", EscapeLdapFilterValue(Username))
             }
-            With ours
+            With searcher
                 .PropertiesToLoad.Add("SAMAccountName")
                 .PropertiesToLoad.Add("memberof")
                 .PropertiesToLoad.Add("cn")
             End With
             Try
-                Dim Res As SearchResult = ours.FindOne()
+                Dim Res As SearchResult = searcher.FindOne()
                 If Res Is Nothing Then
                     Return ""
                 Else
@@ -149,14 +149,14 @@ Public Class ADPlug
             Return False
         Else
             Dim entry As New DirectoryEntry("LDAP://" & _Server, username, password, AuthenticationTypes.Secure)
-            Dim ours As DirectorySearcher = New DirectorySearcher With {
+            Dim searcher As DirectorySearcher = New DirectorySearcher With {
             .SearchRoot = entry,
             .Filter = String.Format("(&(SAMAccountName={0}))", EscapeLdapFilterValue(username))
             }
-            ours.PropertiesToLoad.Add("SAMAccountName")
+            searcher.PropertiesToLoad.Add("SAMAccountName")
 
             Try
-                Dim val As SearchResult = ours.FindOne()
+                Dim val As SearchResult = searcher.FindOne()
                 If val Is Nothing Then Return False
             Catch ex As Exception
                 Return False
@@ -170,14 +170,14 @@ Public Class ADPlug
         Else
 
             Dim entry As DirectoryEntry = GetDirectoryEntry()
-            Dim ours As DirectorySearcher = New DirectorySearcher With {
+            Dim searcher As DirectorySearcher = New DirectorySearcher With {
             .SearchRoot = entry,
             .Filter = String.Format("(&(SAMAccountName={0}))", EscapeLdapFilterValue(Username))
             }
-            ours.PropertiesToLoad.Add("SAMAccountName")
+            searcher.PropertiesToLoad.Add("SAMAccountName")
 
             Try
-                Dim val As SearchResult = ours.FindOne()
+                Dim val As SearchResult = searcher.FindOne()
                 If val Is Nothing Then
                     Return False
                 End If
@@ -320,14 +320,14 @@ Public Class ADPlug
         Else
 
             Dim entry As DirectoryEntry = GetDirectoryEntry()
-            Dim ours As DirectorySearcher = New DirectorySearcher With {
+            Dim searcher As DirectorySearcher = New DirectorySearcher With {
             .SearchRoot = entry,
             .Filter = String.Format("(&(SAMAccountName={0}))", EscapeLdapFilterValue(Username))
             }
-            ours.PropertiesToLoad.Add("SAMAccountName")
+            searcher.PropertiesToLoad.Add("SAMAccountName")
 
             Try
-                Dim user As SearchResult = ours.FindOne
+                Dim user As SearchResult = searcher.FindOne
                 If user IsNot Nothing Then
                     Dim directoryObject = user.GetDirectoryEntry()
                     directoryObject.NativeObject.AccountDisabled = True
@@ -355,14 +355,14 @@ Public Class ADPlug
         Else
 
             Dim entry As DirectoryEntry = GetDirectoryEntry()
-            Dim ours As DirectorySearcher = New DirectorySearcher With {
+            Dim searcher As DirectorySearcher = New DirectorySearcher With {
             .SearchRoot = entry,
             .Filter = String.Format("(&(SAMAccountName={0}))", EscapeLdapFilterValue(Username))
             }
-            ours.PropertiesToLoad.Add("SAMAccountName")
+            searcher.PropertiesToLoad.Add("SAMAccountName")
 
             Try
-                Dim user As SearchResult = ours.FindOne
+                Dim user As SearchResult = searcher.FindOne
                 If user IsNot Nothing Then
                     Dim directoryObject = user.GetDirectoryEntry()
                     directoryObject.NativeObject.AccountDisabled = False
@@ -391,14 +391,14 @@ Public Class ADPlug
             Dim entry As DirectoryEntry = GetDirectoryEntry()
             Dim newuname As DirectoryEntry = GetDirectoryEntry(NewOU)
 
-            Dim ours As DirectorySearcher = New DirectorySearcher With {
+            Dim searcher As DirectorySearcher = New DirectorySearcher With {
             .SearchRoot = entry,
             .Filter = String.Format("(&(SAMAccountName={0}))", EscapeLdapFilterValue(Username))
             }
-            ours.PropertiesToLoad.Add("SAMAccountName")
+            searcher.PropertiesToLoad.Add("SAMAccountName")
 
             Try
-                Dim user As SearchResult = ours.FindOne
+                Dim user As SearchResult = searcher.FindOne
                 If user IsNot Nothing Then
                     Dim directoryObject = user.GetDirectoryEntry()
                     directoryObject.MoveTo(newuname)
@@ -426,14 +426,14 @@ Public Class ADPlug
         Else
 
             Dim entry As DirectoryEntry = GetDirectoryEntry()
-            Dim ours As DirectorySearcher = New DirectorySearcher With {
+            Dim searcher As DirectorySearcher = New DirectorySearcher With {
             .SearchRoot = entry,
             .Filter = String.Format("(&(SAMAccountName={0}))", EscapeLdapFilterValue(Username))
             }
-            ours.PropertiesToLoad.Add("SAMAccountName")
+            searcher.PropertiesToLoad.Add("SAMAccountName")
 
             Try
-                Dim col As SearchResultCollection = ours.FindAll()
+                Dim col As SearchResultCollection = searcher.FindAll()
                 If Strict Then
                     If col.Count > 1 Then Throw New Exception("A more specific search is required!")
                 End If
@@ -459,13 +459,13 @@ Public Class ADPlug
 
             Dim list As New List(Of DirectoryEntry)
             Dim entry As DirectoryEntry = GetDirectoryEntry()
-            Dim ours As DirectorySearcher = New DirectorySearcher With {
+            Dim searcher As DirectorySearcher = New DirectorySearcher With {
             .SearchRoot = entry,
             .Filter = "(&(objectCategory=organizationalUnit))",
             .SearchScope = SearchScope.Subtree
             }
             Try
-                Dim resultcol As SearchResultCollection = ours.FindAll()
+                Dim resultcol As SearchResultCollection = searcher.FindAll()
                 If StartFilter <> "" Then
                     Dim depts = StartFilter.Split(","c)
                     For Each dep In depts
@@ -475,9 +475,9 @@ Public Class ADPlug
 
                 For Each sr As SearchResult In resultcol
                     If sr.Path.Contains(Path) Then
-                        ours.SearchRoot = GetDirectoryEntry(sr.Path)
-                        ours.Filter = "(&(ObjectClass=Group))"
-                        resultcol = ours.FindAll
+                        searcher.SearchRoot = GetDirectoryEntry(sr.Path)
+                        searcher.Filter = "(&(ObjectClass=Group))"
+                        resultcol = searcher.FindAll
                         For Each result As SearchResult In resultcol
                             If StartFilter <> "" Then
                                 For Each c In criteria
@@ -508,13 +508,13 @@ Public Class ADPlug
 
             Dim ou As DirectoryEntry = New DirectoryEntry
             Dim entry As DirectoryEntry = GetDirectoryEntry()
-            Dim ours As DirectorySearcher = New DirectorySearcher With {
+            Dim searcher As DirectorySearcher = New DirectorySearcher With {
             .SearchRoot = entry,
             .Filter = "(&(objectCategory=organizationalUnit))",
             .SearchScope = SearchScope.Subtree
             }
             Try
-                Dim resultcol As SearchResultCollection = ours.FindAll()
+                Dim resultcol As SearchResultCollection = searcher.FindAll()
                 For Each sr As SearchResult In resultcol
                     If sr.Path.Contains(Path) Then
                         ou = GetDirectoryEntry(sr.Path)
@@ -661,37 +661,37 @@ Public Class ADPlug
 
             Dim entry As DirectoryEntry = GetDirectoryEntry()
 
-            Dim Res As DirectoryEntry = entry.Children.Add("CN=" & sUserName & ",CN=Users", "user")
+            Dim NewUser As DirectoryEntry = entry.Children.Add("CN=" & sUserName & ",CN=Users", "user")
 
-            SetADProperty(Res, "givenname", sFirstName)
-            SetADProperty(Res, "sn", sLastName)
-            SetADProperty(Res, "SAMAccountName", sUserName)
-            SetADProperty(Res, "userPrincipalName", sUserName)
-            SetADProperty(Res, "displayName", sFirstName & " " & sLastName)
-            SetADProperty(Res, "name", sFirstName & " " & sLastName)
+            SetADProperty(NewUser, "givenname", sFirstName)
+            SetADProperty(NewUser, "sn", sLastName)
+            SetADProperty(NewUser, "SAMAccountName", sUserName)
+            SetADProperty(NewUser, "userPrincipalName", sUserName)
+            SetADProperty(NewUser, "displayName", sFirstName & " " & sLastName)
+            SetADProperty(NewUser, "name", sFirstName & " " & sLastName)
 
-            Res.CommitChanges()
+            NewUser.CommitChanges()
 
-            Res.Invoke("SetPassword", New Object() {sPassword})
+            NewUser.Invoke("SetPassword", New Object() {sPassword})
 
-            SetADProperty(Res, "LockOutTime", 0)
+            SetADProperty(NewUser, "LockOutTime", 0)
             If Email <> "" Then
-                SetADProperty(Res, "mail", Email)
+                SetADProperty(NewUser, "mail", Email)
             End If
             If Phone <> "" Then
-                SetADProperty(Res, "telephoneNumber", Phone)
+                SetADProperty(NewUser, "telephoneNumber", Phone)
             End If
             If Company <> "" Then
-                SetADProperty(Res, "company", Company)
+                SetADProperty(NewUser, "company", Company)
             End If
             If UserGroup <> "" Then
                 AddUserToGroup(sUserName, UserGroup)
             End If
 
 
-            Res.CommitChanges()
+            NewUser.CommitChanges()
             EnableUser(sUserName)
-            Res.Close()
+            NewUser.Close()
             entry.Close()
             Return True
         Catch ex As Exception
@@ -767,13 +767,13 @@ Public Class ADPlug
         If User.Properties(ctrlName).Value Is Nothing Then Return False
 
         Dim flagValue As Integer = CInt(User.Properties(ctrlName).Value)
-        Dim DecimalValue As UserFlags = CType(flagValue, UserFlags)
+        Dim AccountFlags As UserFlags = CType(flagValue, UserFlags)
 
         Dim flagList() As Long = {1, 2, 4, 8, 16, 32, 64, 128, 256, 512, 1024, 2048, 4096, 8192, 16384, 32768}
 
         Dim boolList(2) As Boolean
         For i As Integer = 0 To 2
-            If ((DecimalValue And (i + 1)) / (i + 1) <> 0) Then
+            If ((AccountFlags And (i + 1)) / (i + 1) <> 0) Then
                 boolList(i) = True
             Else
                 boolList(i) = False
