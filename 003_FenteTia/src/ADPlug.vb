@@ -209,7 +209,7 @@ Public Class ADPlug
                 results = search.FindAll
 
             Catch ex As Exception
-                MessageBox.Show(ex.Message.ToString, "Error!", MessageBoxButtons.OK)
+                MessageBox.Show(ex.Message, "Error!", MessageBoxButtons.OK)
                 Return Nothing
             End Try
 
@@ -567,7 +567,7 @@ Public Class ADPlug
             If r.Count > 0 Then
                 Dim dirobj As DirectoryEntry = GetDirectoryEntry(r(0).Path)
                 If Not IsUserInGroup(Username, grnm) Then
-                    dirobj.Invoke("Add", person.Path.ToString())
+                    dirobj.Invoke("Add", person.Path)
                 End If
                 dirobj.CommitChanges()
                 dirobj.Close()
