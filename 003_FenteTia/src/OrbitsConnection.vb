@@ -432,14 +432,14 @@ Public Class OrbitsConnection
         For Each A As Action(Of String) In PassingNotify
             A.Invoke(N)
         Next
-        Dim Flag As String
-        Flag = ""
-        If Competitors.TryGetValue(strSplit(1), Flag) Then
+        Dim Transponder As String
+        Transponder = ""
+        If Competitors.TryGetValue(strSplit(1), Transponder) Then
             ' White-flag hints go out only for a key already stored by an A record. Each carries
             ' the current laps, the stored value and the flag from the last F record.
             For Each A As Action(Of String, String, String) In SendWhiteFlag
-                If Flag <> "" Then
-                    A.Invoke(CStr(_Laps), Flag, _Flag)
+                If Transponder <> "" Then
+                    A.Invoke(CStr(_Laps), Transponder, _Flag)
                 End If
             Next
         End If
