@@ -4,7 +4,7 @@ manual controller, each on an address of its own (PREFIX.2 to PREFIX.5, PREFIX t
 They answer Ping with their details, take the commands and the editors' configuration frames into
 their state, and print every message they receive ("<ip> <type> got: <message>").
 
-The wire formats, defined once here and in Form1.4.vb (001_DisplayManager):
+The wire formats, defined once here and in Form1.SetupAndDisplayNetwork.vb (001_DisplayManager):
 - Ping answer, from the device to the pinging host on UDP 11000, fields split by "|":
   $Device|type|version|battery %|capabilities|timeouts|bright|MAC (six hex parts split by ",")|
   battery type (0-3)|swap (Yes/No)|aux1|aux2|aux3|aux4|extras (20 light patterns split by ",")

@@ -87,8 +87,8 @@ Partial Public Class Form1
         LoadSettings()
         VersionLabel.Text = "Version: " & GetType(Form1).Assembly.GetName().Version.ToString
 
-        ' The columns Form1.2.vb's editors read by index; column 9 holds the TickCount of the last
-        ' answer, which DisplayRefresher reads.
+        ' The columns Form1.FeedMessagesAndDeviceMenus.vb's editors read by index; column 9 holds
+        ' the TickCount of the last answer, which DisplayRefresher reads.
         Displays.View = View.Details
         For Each Header As String In {"IP", "Type", "Version", "Battery", "Capabilities", "Timeouts", "Bright", "MAC", "Battery Type", "Seen", "Swap", "Aux 1", "Aux 2", "Aux 3", "Aux 4", "Extras"}
             Displays.Columns.Add(Header)
