@@ -6,7 +6,7 @@ Partial Public Class Form1
 
 
     ''' <summary>
-    ''' Towers are pinged on this port; every other send in this form uses 11000.
+    ''' Towers are pinged on this port; every other send in this form uses SndPort.
     ''' </summary>
     Private Const TowerPort As Integer = 11011
 
@@ -188,7 +188,7 @@ Partial Public Class Form1
         Dim SelectedItem As ListViewItem = Displays.FocusedItem
         If Not SelectedItem Is Nothing Then
             ' The item text is the device IP.
-            SendShortMessage(Displays.Items(SelectedItem.Index).Text, "TBright", 11000)
+            SendShortMessage(Displays.Items(SelectedItem.Index).Text, "TBright", SndPort)
         Else
             MessageBox.Show("Please Select a display and try again")
         End If
@@ -197,7 +197,7 @@ Partial Public Class Form1
     Private Sub SendTestMessage()
         Dim SelectedItem As ListViewItem = Displays.FocusedItem
         If Not SelectedItem Is Nothing Then
-            SendShortMessage(Displays.Items(SelectedItem.Index).Text, "Test", 11000)
+            SendShortMessage(Displays.Items(SelectedItem.Index).Text, "Test", SndPort)
         Else
             MessageBox.Show("Please Select a display and try again")
         End If
@@ -206,7 +206,7 @@ Partial Public Class Form1
     Private Sub ToggleBlank()
         Dim SelectedItem As ListViewItem = Displays.FocusedItem
         If Not SelectedItem Is Nothing Then
-            SendShortMessage(Displays.Items(SelectedItem.Index).Text, "TBlank", 11000)
+            SendShortMessage(Displays.Items(SelectedItem.Index).Text, "TBlank", SndPort)
         Else
             MessageBox.Show("Please Select a display and try again")
         End If
@@ -218,7 +218,7 @@ Partial Public Class Form1
         If MessageBox.Show("Are you sure you want to reset this Device?", "Danger Will Robinson", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.Yes Then
             Dim SelectedItem As ListViewItem = Displays.FocusedItem
             If Not SelectedItem Is Nothing Then
-                SendShortMessage(Displays.Items(SelectedItem.Index).Text, "Reset", 11000)
+                SendShortMessage(Displays.Items(SelectedItem.Index).Text, "Reset", SndPort)
                 If Not SelectedItem Is Nothing Then
                     Displays.Items.RemoveAt(SelectedItem.Index)
                 Else
@@ -445,7 +445,7 @@ Partial Public Class Form1
 
     Private Sub SelectController()
         ' Pings go to the broadcast address on both the display port and TowerPort.
-        SendShortMessage(BroadcastAddress, "Ping", 11000)
+        SendShortMessage(BroadcastAddress, "Ping", SndPort)
         SendShortMessage(BroadcastAddress, "Ping", TowerPort)
         ' Starts a countdown of 10, and MCIPAdd records the IP of the chosen controller. This is
         ' reached only from the menu, which is built only when an item is focused.
@@ -574,26 +574,25 @@ Partial Public Class Form1
         ' Only a parsable address is sent to. Cancel returns an empty string, which fails
         ' TryParse, so nothing is sent.
         If System.Net.IPAddress.TryParse(ipAddress, ipAddress2) Then
-            SendShortMessage(ResetIp, "Reset", 11000)
+            SendShortMessage(ResetIp, "Reset", SndPort)
         End If
     End Sub
 
     Private Sub ResetAllConnectedToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ResetAllConnectedToolStripMenuItem.Click
         Dim YesNo As Integer
         YesNo = MessageBox.Show("Are you sure you want to reset all the displays on the network?", "Danger Will Robinson", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
-        ' 7 is DialogResult.No and 6 is DialogResult.Yes.
-        If YesNo = 7 Then
+        If YesNo = DialogResult.No Then
             MessageBox.Show("Thank Jebus")
-        ElseIf YesNo = 6 Then
+        ElseIf YesNo = DialogResult.Yes Then
             YesNo = MessageBox.Show("No one will help you if you screw things up!", "Your On Your Own!!!", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
 
-            If YesNo = 7 Then
+            If YesNo = DialogResult.No Then
                 MessageBox.Show("Your Lucky")
-            ElseIf YesNo = 6 Then
+            ElseIf YesNo = DialogResult.Yes Then
                 MessageBox.Show("OK. So Every display thats connected to the network has just been reset to factory defaults. Enjoy the headache. :)")
-                ' Sent only on port 11000, not on TowerPort, and list rows are left in place. The
+                ' Sent only on SndPort, not on TowerPort, and list rows are left in place. The
                 ' message above is shown before the send happens.
-                SendShortMessage(BroadcastAddress, "Reset", 11000)
+                SendShortMessage(BroadcastAddress, "Reset", SndPort)
             End If
         End If
     End Sub
