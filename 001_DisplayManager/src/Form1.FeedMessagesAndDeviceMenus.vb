@@ -14,30 +14,30 @@ Partial Public Class Form1
 
     Sub EStringMessageManager(ByVal EMessage As String, ByVal StringIn As Integer)
 
-        Dim EsplitData As String()
-        EsplitData = Split(EMessage, Chr(34))
+        Dim QuotedFields As String()
+        QuotedFields = Split(EMessage, Chr(34))
         ' Splitting on the double quote leaves the quoted key at index 1 and its quoted value at
         ' index 3. A message with fewer than two quoted strings throws here.
-        If EsplitData(1) = "TRACKNAME" Then
+        If QuotedFields(1) = "TRACKNAME" Then
             ' StringIn selects the track: 0 is primary, 1 is secondary, and any other value
             ' changes no label.
-            If StringIn = 0 And PrimaryTrack.Text <> EsplitData(3) Then
-                UpdateText(PrimaryTrack, EsplitData(3))
-                ProcessRecords.LoadTrackRecordName(0, EsplitData(3))
-            ElseIf StringIn = 1 And SecondaryTrack.Text <> EsplitData(3) Then
-                UpdateText(SecondaryTrack, EsplitData(3))
-                ProcessRecords.LoadTrackRecordName(1, EsplitData(3))
+            If StringIn = 0 And PrimaryTrack.Text <> QuotedFields(3) Then
+                UpdateText(PrimaryTrack, QuotedFields(3))
+                ProcessRecords.LoadTrackRecordName(0, QuotedFields(3))
+            ElseIf StringIn = 1 And SecondaryTrack.Text <> QuotedFields(3) Then
+                UpdateText(SecondaryTrack, QuotedFields(3))
+                ProcessRecords.LoadTrackRecordName(1, QuotedFields(3))
             End If
-        ElseIf EsplitData(1) = "TRACKLENGTH" Then
-            If StringIn = 0 And PrimaryTrackLength.Text <> EsplitData(3) + " Km" Then
-                UpdateText(PrimaryTrackLength, EsplitData(3) + " Km")
+        ElseIf QuotedFields(1) = "TRACKLENGTH" Then
+            If StringIn = 0 And PrimaryTrackLength.Text <> QuotedFields(3) + " Km" Then
+                UpdateText(PrimaryTrackLength, QuotedFields(3) + " Km")
                 ' Convert.ToDecimal parses with the current culture and throws FormatException on
                 ' non-numeric text, after the label has already been updated.
-                PrimaryLength = Convert.ToDecimal(EsplitData(3))
+                PrimaryLength = Convert.ToDecimal(QuotedFields(3))
                 ProcessRecords.LoadTrackRecordLength(0, PrimaryLength)
-            ElseIf StringIn = 1 And SecondaryTrackLength.Text <> EsplitData(3) + " Km" Then
-                UpdateText(SecondaryTrackLength, EsplitData(3) + " Km")
-                SecondaryLength = Convert.ToDecimal(EsplitData(3))
+            ElseIf StringIn = 1 And SecondaryTrackLength.Text <> QuotedFields(3) + " Km" Then
+                UpdateText(SecondaryTrackLength, QuotedFields(3) + " Km")
+                SecondaryLength = Convert.ToDecimal(QuotedFields(3))
                 ProcessRecords.LoadTrackRecordLength(1, SecondaryLength)
             End If
         End If
@@ -49,36 +49,36 @@ Partial Public Class Form1
 
         '$DisplayPacket,Data1,Data2,Data3,Data4,Data5,<CR>  (This can be done with splitting the string with a comma "," which is converted to char 44
         '$DisplayPacket,15,Time,12.347,Speed,164,Laps,-,Time,12.409 (-1.212),<CR>
-        Dim FsplitData As String()
+        Dim CommaFields As String()
         ' In the comma split, index 0 is the header and index 1 is the lap count, e.g. "15" in the
         ' sample above.
-        FsplitData = Split(FMessage, ",")
-        Dim Fsplit2Data As String()
+        CommaFields = Split(FMessage, ",")
+        Dim QuotedFields As String()
         ' Splitting on the double quote puts each quoted field at an odd index, so 1, 3, 5 and 7
         ' are the first four quoted values. A packet with fewer than four quoted fields throws
         ' IndexOutOfRangeException here or below.
-        Fsplit2Data = Split(FMessage, Chr(34))
+        QuotedFields = Split(FMessage, Chr(34))
 
         ' PrimaryArray caches the last lap count and the four quoted fields, and must hold at
         ' least five entries. Only a difference in one of them marks the data as changed, so
         ' repeated identical packets cause no work.
-        If StringIn = 0 And (PrimaryArray(0) <> FsplitData(1) Or PrimaryArray(1) <> Fsplit2Data(1) Or PrimaryArray(2) <> Fsplit2Data(3) Or PrimaryArray(3) <> Fsplit2Data(5) Or PrimaryArray(4) <> Fsplit2Data(7)) Then
-            PrimaryArray(0) = FsplitData(1)
-            PrimaryArray(1) = Fsplit2Data(1)
-            PrimaryArray(2) = Fsplit2Data(3)
-            PrimaryArray(3) = Fsplit2Data(5)
-            PrimaryArray(4) = Fsplit2Data(7)
+        If StringIn = 0 And (PrimaryArray(0) <> CommaFields(1) Or PrimaryArray(1) <> QuotedFields(1) Or PrimaryArray(2) <> QuotedFields(3) Or PrimaryArray(3) <> QuotedFields(5) Or PrimaryArray(4) <> QuotedFields(7)) Then
+            PrimaryArray(0) = CommaFields(1)
+            PrimaryArray(1) = QuotedFields(1)
+            PrimaryArray(2) = QuotedFields(3)
+            PrimaryArray(3) = QuotedFields(5)
+            PrimaryArray(4) = QuotedFields(7)
             DataChanged = True
             ' Restarts the primary countdown at 5 on each change.
             PrimaryDC = 5
         End If
 
-        If StringIn = 1 And (SecondaryArray(0) <> FsplitData(1) Or SecondaryArray(1) <> Fsplit2Data(1) Or SecondaryArray(2) <> Fsplit2Data(3) Or SecondaryArray(3) <> Fsplit2Data(5) Or SecondaryArray(4) <> Fsplit2Data(7)) Then
-            SecondaryArray(0) = FsplitData(1)
-            SecondaryArray(1) = Fsplit2Data(1)
-            SecondaryArray(2) = Fsplit2Data(3)
-            SecondaryArray(3) = Fsplit2Data(5)
-            SecondaryArray(4) = Fsplit2Data(7)
+        If StringIn = 1 And (SecondaryArray(0) <> CommaFields(1) Or SecondaryArray(1) <> QuotedFields(1) Or SecondaryArray(2) <> QuotedFields(3) Or SecondaryArray(3) <> QuotedFields(5) Or SecondaryArray(4) <> QuotedFields(7)) Then
+            SecondaryArray(0) = CommaFields(1)
+            SecondaryArray(1) = QuotedFields(1)
+            SecondaryArray(2) = QuotedFields(3)
+            SecondaryArray(3) = QuotedFields(5)
+            SecondaryArray(4) = QuotedFields(7)
             ' A secondary change raises DataChanged only while the primary thread is not running.
             ' PrimaryThread must already be assigned or this line throws.
             If PrimaryThread.IsAlive = False Then
@@ -88,7 +88,7 @@ Partial Public Class Form1
         End If
 
         ' 9999 is the lap value shown as "Laps: --" rather than a number.
-        If FsplitData(1) = "9999" Then
+        If CommaFields(1) = "9999" Then
             If StringIn = 0 And PrimaryLaps.Text <> "Laps: --" Then
                 UpdateText(PrimaryLaps, "Laps: --")
             ElseIf StringIn = 1 And SecondaryLaps.Text <> "Laps: --" Then
@@ -97,43 +97,43 @@ Partial Public Class Form1
         Else
             ' Text is compared first so the label is only rewritten when the lap count actually
             ' changes.
-            If StringIn = 0 And PrimaryLaps.Text <> ("Laps: " + FsplitData(1)) Then
-                UpdateText(PrimaryLaps, "Laps: " + FsplitData(1))
-            ElseIf StringIn = 1 And SecondaryLaps.Text <> "Laps: " + FsplitData(1) Then
-                UpdateText(SecondaryLaps, "Laps: " + FsplitData(1))
+            If StringIn = 0 And PrimaryLaps.Text <> ("Laps: " + CommaFields(1)) Then
+                UpdateText(PrimaryLaps, "Laps: " + CommaFields(1))
+            ElseIf StringIn = 1 And SecondaryLaps.Text <> "Laps: " + CommaFields(1) Then
+                UpdateText(SecondaryLaps, "Laps: " + CommaFields(1))
             End If
         End If
 
         ' The flag field is matched exactly, trailing spaces included, each value six characters
         ' long. Six spaces give purple, "Red   ", "Yellow" and "Green " give their colours, and
         ' any other text gives black. Trimming the field would break every match except "Yellow".
-        If PrimaryOldFlag <> Fsplit2Data(7) And StringIn = 0 Then
-            If Fsplit2Data(7) = "      " Then
+        If PrimaryOldFlag <> QuotedFields(7) And StringIn = 0 Then
+            If QuotedFields(7) = "      " Then
                 UpdateImage(PrimaryFlag, My.Resources.purpleflag)
-            ElseIf Fsplit2Data(7) = "Red   " Then
+            ElseIf QuotedFields(7) = "Red   " Then
                 UpdateImage(PrimaryFlag, My.Resources.redflag)
-            ElseIf Fsplit2Data(7) = "Yellow" Then
+            ElseIf QuotedFields(7) = "Yellow" Then
                 UpdateImage(PrimaryFlag, My.Resources.yellowflag)
-            ElseIf Fsplit2Data(7) = "Green " Then
+            ElseIf QuotedFields(7) = "Green " Then
                 UpdateImage(PrimaryFlag, My.Resources.greenflag)
             Else
                 UpdateImage(PrimaryFlag, My.Resources.blackflag)
             End If
             ' Stored after drawing so the same flag is not redrawn on the next packet.
-            PrimaryOldFlag = Fsplit2Data(7)
-        ElseIf SecondaryOldFlag <> Fsplit2Data(7) And StringIn = 1 Then
-            If Fsplit2Data(7) = "      " Then
+            PrimaryOldFlag = QuotedFields(7)
+        ElseIf SecondaryOldFlag <> QuotedFields(7) And StringIn = 1 Then
+            If QuotedFields(7) = "      " Then
                 UpdateImage(SecondaryFlag, My.Resources.purpleflag)
-            ElseIf Fsplit2Data(7) = "Red   " Then
+            ElseIf QuotedFields(7) = "Red   " Then
                 UpdateImage(SecondaryFlag, My.Resources.redflag)
-            ElseIf Fsplit2Data(7) = "Yellow" Then
+            ElseIf QuotedFields(7) = "Yellow" Then
                 UpdateImage(SecondaryFlag, My.Resources.yellowflag)
-            ElseIf Fsplit2Data(7) = "Green " Then
+            ElseIf QuotedFields(7) = "Green " Then
                 UpdateImage(SecondaryFlag, My.Resources.greenflag)
             Else
                 UpdateImage(SecondaryFlag, My.Resources.blackflag)
             End If
-            SecondaryOldFlag = Fsplit2Data(7)
+            SecondaryOldFlag = QuotedFields(7)
         End If
     End Sub
 
