@@ -247,14 +247,14 @@ Partial Public Class Form1
     ''' ManualControllerMenuChoice. The same number means a different action for each device type,
     ''' e.g. 3 is Remove for a light control but Send Test Message for a manual controller.
     ''' </summary>
-    Private Sub PictureBox1_MouseUp(sender As Object, e As MouseEventArgs) Handles Displays.MouseUp
+    Private Sub Displays_MouseUp(sender As Object, e As MouseEventArgs) Handles Displays.MouseUp
         If e.Button = MouseButtons.Right Then
-            Dim cmnuTest As New ContextMenuStrip
+            Dim DeviceMenu As New ContextMenuStrip
             If IsNothing(Displays.FocusedItem) Then
             Else
                 If Displays.Items(Displays.FocusedItem.Index).SubItems.Item(1).Text = "TowerDisplay" Then
-                    cmnuTest.Items.Add(Displays.Items(Displays.FocusedItem.Index).Text).Enabled = False
-                    Dim TemItem As ToolStripItem = cmnuTest.Items.Add("Edit Tower")
+                    DeviceMenu.Items.Add(Displays.Items(Displays.FocusedItem.Index).Text).Enabled = False
+                    Dim TemItem As ToolStripItem = DeviceMenu.Items.Add("Edit Tower")
                     ' MyFunctionsEnabled is read at indexes 1, 5 and 6, so it must hold at least
                     ' seven entries.
                     If DisplayThreadRun = False Or MyFunctionsEnabled(6) = False Then
@@ -262,129 +262,129 @@ Partial Public Class Form1
                     End If
                     TemItem.Tag = 2
                     AddHandler TemItem.Click, AddressOf ManualControllerMenuChoice
-                    TemItem = cmnuTest.Items.Add("Remove Tower from List")
+                    TemItem = DeviceMenu.Items.Add("Remove Tower from List")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 4
                     AddHandler TemItem.Click, AddressOf ManualControllerMenuChoice
-                    TemItem = cmnuTest.Items.Add("Reset Tower IP and MAC")
+                    TemItem = DeviceMenu.Items.Add("Reset Tower IP and MAC")
                     If DisplayThreadRun = False Or MyFunctionsEnabled(6) = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 5
                     AddHandler TemItem.Click, AddressOf ManualControllerMenuChoice
                 ElseIf Displays.Items(Displays.FocusedItem.Index).SubItems.Item(1).Text = "LightControl" Then
-                    cmnuTest.Items.Add(Displays.Items(Displays.FocusedItem.Index).Text).Enabled = False
-                    Dim TemItem As ToolStripItem = cmnuTest.Items.Add("Edit Light Control")
+                    DeviceMenu.Items.Add(Displays.Items(Displays.FocusedItem.Index).Text).Enabled = False
+                    Dim TemItem As ToolStripItem = DeviceMenu.Items.Add("Edit Light Control")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 2
                     AddHandler TemItem.Click, AddressOf LightControlMenuChoice
-                    TemItem = cmnuTest.Items.Add("Remove Controller from List")
+                    TemItem = DeviceMenu.Items.Add("Remove Controller from List")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 3
                     AddHandler TemItem.Click, AddressOf LightControlMenuChoice
-                    TemItem = cmnuTest.Items.Add("Reset Controller IP and MAC")
+                    TemItem = DeviceMenu.Items.Add("Reset Controller IP and MAC")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 4
                     AddHandler TemItem.Click, AddressOf LightControlMenuChoice
                 ElseIf Displays.Items(Displays.FocusedItem.Index).SubItems.Item(1).Text = "ManualController" Then
-                    cmnuTest.Items.Add(Displays.Items(Displays.FocusedItem.Index).Text).Enabled = False
-                    Dim TemItem As ToolStripItem = cmnuTest.Items.Add("Select Manual Controller")
+                    DeviceMenu.Items.Add(Displays.Items(Displays.FocusedItem.Index).Text).Enabled = False
+                    Dim TemItem As ToolStripItem = DeviceMenu.Items.Add("Select Manual Controller")
                     If DisplayThreadRun = False Or MyFunctionsEnabled(1) = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 1
                     AddHandler TemItem.Click, AddressOf ManualControllerMenuChoice
-                    TemItem = cmnuTest.Items.Add("Edit Manual Controller")
+                    TemItem = DeviceMenu.Items.Add("Edit Manual Controller")
                     If DisplayThreadRun = False Or MyFunctionsEnabled(1) = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 2
                     AddHandler TemItem.Click, AddressOf ManualControllerMenuChoice
-                    TemItem = cmnuTest.Items.Add("Send Test Message")
+                    TemItem = DeviceMenu.Items.Add("Send Test Message")
                     If DisplayThreadRun = False Or MyFunctionsEnabled(5) = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 3
                     AddHandler TemItem.Click, AddressOf ManualControllerMenuChoice
-                    TemItem = cmnuTest.Items.Add("Remove Manual Controller from List")
+                    TemItem = DeviceMenu.Items.Add("Remove Manual Controller from List")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 4
                     AddHandler TemItem.Click, AddressOf ManualControllerMenuChoice
-                    TemItem = cmnuTest.Items.Add("Reset Manual Controllers IP and MAC")
+                    TemItem = DeviceMenu.Items.Add("Reset Manual Controllers IP and MAC")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 5
                     AddHandler TemItem.Click, AddressOf ManualControllerMenuChoice
                 ElseIf Displays.Items(Displays.FocusedItem.Index).SubItems.Item(1).Text = "Race Display 2" Then
-                    cmnuTest.Items.Add(Displays.Items(Displays.FocusedItem.Index).Text).Enabled = False
-                    Dim TemItem As ToolStripItem = cmnuTest.Items.Add("Toggle Brightness")
+                    DeviceMenu.Items.Add(Displays.Items(Displays.FocusedItem.Index).Text).Enabled = False
+                    Dim TemItem As ToolStripItem = DeviceMenu.Items.Add("Toggle Brightness")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 1
                     AddHandler TemItem.Click, AddressOf DisplaysMenuChoice
-                    TemItem = cmnuTest.Items.Add("Toggle Blank")
+                    TemItem = DeviceMenu.Items.Add("Toggle Blank")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 2
                     AddHandler TemItem.Click, AddressOf DisplaysMenuChoice
-                    TemItem = cmnuTest.Items.Add("Send Test Message")
+                    TemItem = DeviceMenu.Items.Add("Send Test Message")
                     If DisplayThreadRun = False Or MyFunctionsEnabled(5) = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 4
                     AddHandler TemItem.Click, AddressOf DisplaysMenuChoice
-                    TemItem = cmnuTest.Items.Add("Remove Display from List")
+                    TemItem = DeviceMenu.Items.Add("Remove Display from List")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 5
                     AddHandler TemItem.Click, AddressOf DisplaysMenuChoice
                 ElseIf Not Displays.Items(Displays.FocusedItem.Index).SubItems.Item(1).Text = "Race Display 2" Then
-                    cmnuTest.Items.Add(Displays.Items(Displays.FocusedItem.Index).Text).Enabled = False
-                    Dim TemItem As ToolStripItem = cmnuTest.Items.Add("Toggle Brightness")
+                    DeviceMenu.Items.Add(Displays.Items(Displays.FocusedItem.Index).Text).Enabled = False
+                    Dim TemItem As ToolStripItem = DeviceMenu.Items.Add("Toggle Brightness")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 1
                     AddHandler TemItem.Click, AddressOf DisplaysMenuChoice
-                    TemItem = cmnuTest.Items.Add("Toggle Blank")
+                    TemItem = DeviceMenu.Items.Add("Toggle Blank")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 2
                     AddHandler TemItem.Click, AddressOf DisplaysMenuChoice
-                    TemItem = cmnuTest.Items.Add("Edit Display")
+                    TemItem = DeviceMenu.Items.Add("Edit Display")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 3
                     AddHandler TemItem.Click, AddressOf DisplaysMenuChoice
-                    TemItem = cmnuTest.Items.Add("Send Test Message")
+                    TemItem = DeviceMenu.Items.Add("Send Test Message")
                     If DisplayThreadRun = False Or MyFunctionsEnabled(5) = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 4
                     AddHandler TemItem.Click, AddressOf DisplaysMenuChoice
-                    TemItem = cmnuTest.Items.Add("Remove Display from List")
+                    TemItem = DeviceMenu.Items.Add("Remove Display from List")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
                     TemItem.Tag = 5
                     AddHandler TemItem.Click, AddressOf DisplaysMenuChoice
-                    TemItem = cmnuTest.Items.Add("Reset Display IP and MAC")
+                    TemItem = DeviceMenu.Items.Add("Reset Display IP and MAC")
                     If DisplayThreadRun = False Then
                         TemItem.Enabled = False
                     End If
@@ -392,14 +392,14 @@ Partial Public Class Form1
                     AddHandler TemItem.Click, AddressOf DisplaysMenuChoice
                 End If
             End If
-            cmnuTest.Show(Displays, e.Location)
+            DeviceMenu.Show(Displays, e.Location)
         End If
     End Sub
 
 
     Private Sub DisplaysMenuChoice(sender As Object, e As EventArgs)
         ' Items.Add with text on a ContextMenuStrip creates a ToolStripMenuItem, so this cast
-        ' holds for the menus built in PictureBox1_MouseUp.
+        ' holds for the menus built in Displays_MouseUp.
         Select Case CInt(CType(sender, ToolStripMenuItem).Tag)
 
             Case 1
