@@ -232,15 +232,15 @@ Partial Public Class Form1
                 Dim Car As String() = CarDetails(Fields(1), StringIn)
                 ' Both readers come here, so the check thread and its fields are taken under a lock.
                 SyncLock CheckLock
-                    If Car(1) <> "" And (t Is Nothing OrElse Not t.IsAlive) Then
-                        t_StringIn = StringIn
-                        t_Time = Fields(2)
-                        t_ClassList = Car(1)
-                        t_Car = Car(0)
-                        t_Laps = If(StringIn = 0, PrimaryArray(0), SecondaryArray(0))
-                        t = New Thread(AddressOf CheckRecord)
-                        t.IsBackground = True
-                        t.Start()
+                    If Car(1) <> "" And (CheckThread Is Nothing OrElse Not CheckThread.IsAlive) Then
+                        CheckStringIn = StringIn
+                        CheckLapTime = Fields(2)
+                        CheckClassList = Car(1)
+                        CheckCar = Car(0)
+                        CheckLaps = If(StringIn = 0, PrimaryArray(0), SecondaryArray(0))
+                        CheckThread = New Thread(AddressOf CheckRecord)
+                        CheckThread.IsBackground = True
+                        CheckThread.Start()
                     End If
                 End SyncLock
             Case "$I"
@@ -291,7 +291,7 @@ Partial Public Class Form1
 
     Private Sub CheckRecord()
         Try
-            ProcessRecords.CheckFastTime(t_StringIn, Val(t_Laps), t_Time, t_ClassList, t_Car)
+            ProcessRecords.CheckFastTime(CheckStringIn, Val(CheckLaps), CheckLapTime, CheckClassList, CheckCar)
         Catch ex As Exception
             Console.WriteLine(ex.Message)
         End Try

@@ -166,12 +166,12 @@ Partial Public Class Form1
 
     Private PrimaryRacers As Dictionary(Of String, String)
     Private SecondaryRacers As Dictionary(Of String, String)
-    Dim t As Thread
-    Dim t_StringIn As String
-    Dim t_Time As String
-    Dim t_ClassList As String
-    Dim t_Car As String
-    Dim t_Laps As String
+    Dim CheckThread As Thread
+    Dim CheckStringIn As String
+    Dim CheckLapTime As String
+    Dim CheckClassList As String
+    Dim CheckCar As String
+    Dim CheckLaps As String
     Private PrimaryClassList As String
     Private SecondaryClassList As String
     Dim GLOIP As IPAddress
