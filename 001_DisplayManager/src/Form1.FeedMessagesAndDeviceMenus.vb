@@ -569,11 +569,10 @@ Partial Public Class Form1
         Dim ResetIp As String
 
         ResetIp = InputBox("Enter an IP Address to have it reset to factory defaults.", "Reset IP Display", "192.168.10.0")
-        Dim ipAddress As String = ResetIp
-        Dim ipAddress2 As System.Net.IPAddress = Nothing
+        Dim ParsedAddress As System.Net.IPAddress = Nothing
         ' Only a parsable address is sent to. Cancel returns an empty string, which fails
         ' TryParse, so nothing is sent.
-        If System.Net.IPAddress.TryParse(ipAddress, ipAddress2) Then
+        If System.Net.IPAddress.TryParse(ResetIp, ParsedAddress) Then
             SendShortMessage(ResetIp, "Reset", SndPort)
         End If
     End Sub
