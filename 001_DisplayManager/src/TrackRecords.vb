@@ -399,24 +399,21 @@ Public Class TrackRecords
 
     Private Sub EditTime()
         Dim Time As String = TimeList.Items.Item(TimeList.FocusedItem.Index).SubItems(0).Text
-        Dim istime As String = TimeList.Items.Item(TimeList.FocusedItem.Index).SubItems(1).Text
+        Dim idate As String = TimeList.Items.Item(TimeList.FocusedItem.Index).SubItems(1).Text
         Dim iclass As String = TimeList.Items.Item(TimeList.FocusedItem.Index).SubItems(2).Text
         Dim icomment As String = TimeList.Items.Item(TimeList.FocusedItem.Index).SubItems(3).Text
         ' ListItem updated in New Fast time function
-        NewFastTime(TimeList.FocusedItem.Index, Time, istime, iclass, icomment)
+        NewFastTime(TimeList.FocusedItem.Index, Time, idate, iclass, icomment)
     End Sub
 
     Private Sub EditTotalTime()
-        ' The variable names do not match the columns they read. ilap holds column 4, the comment,
-        ' and icomment holds column 3, the laps. The call below passes them in swapped order, so
-        ' laps still reach LapsIn. Rename both together or neither.
         Dim Time As String = TotalTimeList.Items.Item(TotalTimeList.FocusedItem.Index).SubItems(0).Text
-        Dim istime As String = TotalTimeList.Items.Item(TotalTimeList.FocusedItem.Index).SubItems(1).Text
+        Dim idate As String = TotalTimeList.Items.Item(TotalTimeList.FocusedItem.Index).SubItems(1).Text
         Dim iclass As String = TotalTimeList.Items.Item(TotalTimeList.FocusedItem.Index).SubItems(2).Text
-        Dim ilap As String = TotalTimeList.Items.Item(TotalTimeList.FocusedItem.Index).SubItems(4).Text
-        Dim icomment As String = TotalTimeList.Items.Item(TotalTimeList.FocusedItem.Index).SubItems(3).Text
+        Dim icomment As String = TotalTimeList.Items.Item(TotalTimeList.FocusedItem.Index).SubItems(4).Text
+        Dim ilap As String = TotalTimeList.Items.Item(TotalTimeList.FocusedItem.Index).SubItems(3).Text
         ' ListItem updated in New Total time function
-        NewTotalTime(TotalTimeList.FocusedItem.Index, Time, istime, iclass, icomment, ilap)
+        NewTotalTime(TotalTimeList.FocusedItem.Index, Time, idate, iclass, ilap, icomment)
     End Sub
 
     Private Sub CreateTrack(Optional ByVal TrackName As String = "", Optional ByVal TrackDistance As String = "", Optional ByVal PopupName As String = "")
