@@ -339,12 +339,12 @@ Public Class RecordsFromServer
 
     Private Sub EditTime()
 
-        Dim t1 As String = TimeList.Items(TimeList.FocusedItem.Index).SubItems(0).Text
-        Dim t2 As String = TimeList.Items(TimeList.FocusedItem.Index).SubItems(1).Text
-        Dim t3 As String = TimeList.Items(TimeList.FocusedItem.Index).SubItems(2).Text
-        Dim t4 As String = TimeList.Items(TimeList.FocusedItem.Index).SubItems(3).Text
+        Dim Time As String = TimeList.Items(TimeList.FocusedItem.Index).SubItems(0).Text
+        Dim TimeDate As String = TimeList.Items(TimeList.FocusedItem.Index).SubItems(1).Text
+        Dim TimeCarClass As String = TimeList.Items(TimeList.FocusedItem.Index).SubItems(2).Text
+        Dim TimeComment As String = TimeList.Items(TimeList.FocusedItem.Index).SubItems(3).Text
 
-        NewFastTime(TimeList.FocusedItem.Index, t1, t2, t3, t4)
+        NewFastTime(TimeList.FocusedItem.Index, Time, TimeDate, TimeCarClass, TimeComment)
 
     End Sub
 
@@ -375,13 +375,13 @@ Public Class RecordsFromServer
     End Sub
 
     Private Sub EditTotalTime()
-        Dim t1 As String = TotalTimeList.Items(TotalTimeList.FocusedItem.Index).SubItems(0).Text
-        Dim t2 As String = TotalTimeList.Items(TotalTimeList.FocusedItem.Index).SubItems(1).Text
-        Dim t3 As String = TotalTimeList.Items(TotalTimeList.FocusedItem.Index).SubItems(2).Text
-        Dim t4 As String = TotalTimeList.Items(TotalTimeList.FocusedItem.Index).SubItems(4).Text
-        Dim t5 As String = TotalTimeList.Items(TotalTimeList.FocusedItem.Index).SubItems(3).Text
+        Dim Time As String = TotalTimeList.Items(TotalTimeList.FocusedItem.Index).SubItems(0).Text
+        Dim TimeDate As String = TotalTimeList.Items(TotalTimeList.FocusedItem.Index).SubItems(1).Text
+        Dim TimeCarClass As String = TotalTimeList.Items(TotalTimeList.FocusedItem.Index).SubItems(2).Text
+        Dim TimeComment As String = TotalTimeList.Items(TotalTimeList.FocusedItem.Index).SubItems(4).Text
+        Dim TimeLaps As String = TotalTimeList.Items(TotalTimeList.FocusedItem.Index).SubItems(3).Text
 
-        NewTotalTime(TotalTimeList.FocusedItem.Index, t1, t2, t3, t5, t4)
+        NewTotalTime(TotalTimeList.FocusedItem.Index, Time, TimeDate, TimeCarClass, TimeLaps, TimeComment)
 
     End Sub
 
