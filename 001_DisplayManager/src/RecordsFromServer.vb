@@ -316,13 +316,10 @@ Public Class RecordsFromServer
         With NewTrack
             .NameIn = "Edit Track Record"
             .TrackNameOut = TrackList.Items(TrackList.FocusedItem.Index).SubItems(0).Text
-            Dim TempString As String = TrackList.Items(TrackList.FocusedItem.Index).SubItems(1).Text
-            Dim TempList As String() = TempString.Split(" "c)
-            .TrackDistanceOut = TempList(0)
+            .TrackDistanceOut = TrackList.Items(TrackList.FocusedItem.Index).SubItems(1).Text.Split(" "c)(0)
         End With
         Try
-            Dim temp As DialogResult = NewTrack.ShowDialog()
-            If temp = System.Windows.Forms.DialogResult.OK Then
+            If NewTrack.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Dim NewName As String = NewTrack.TrackNameOut & "." & NewTrack.TrackDistanceOut
                 If NewName <> StartName Then
                     V_TrackList.Item(TrackList.FocusedItem.Index) = NewName
@@ -359,8 +356,7 @@ Public Class RecordsFromServer
         End If
 
         Try
-            Dim temp As DialogResult = NewTime.ShowDialog()
-            If temp = System.Windows.Forms.DialogResult.OK Then
+            If NewTime.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 If Edit <> -1 Then
                     TimeList.Items.RemoveAt(Edit)
                     AddItemTimeList(Edit, NewTime.TimeIn, NewTime.DateIn, NewTime.ClassIn, NewTime.CommentIn)
@@ -397,8 +393,7 @@ Public Class RecordsFromServer
         End If
 
         Try
-            Dim temp As DialogResult = NewTime.ShowDialog()
-            If temp = System.Windows.Forms.DialogResult.OK Then
+            If NewTime.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 If Edit <> -1 Then
                     TotalTimeList.Items.RemoveAt(Edit)
                     AddItemTotalTimeList(Edit, NewTime.TimeIn, NewTime.DateIn, NewTime.ClassIn, NewTime.LapsIn, NewTime.CommentIn)
@@ -513,10 +508,9 @@ Public Class RecordsFromServer
     Sub ServerProcessStream()
         Try
             Dim OrderList As String() = Nothing
-            Dim data As [Byte]() = New [Byte](-1) {}
             Dim readBuffer As [Byte]() = New [Byte](5000) {}
 
-            data = System.Text.Encoding.ASCII.GetBytes("$" & Encrypt("1*" & UsernameTB.Text & "*" & PasswordTB.Text, System.DateTime.Now) & vbCr)
+            Dim data As [Byte]() = System.Text.Encoding.ASCII.GetBytes("$" & Encrypt("1*" & UsernameTB.Text & "*" & PasswordTB.Text, System.DateTime.Now) & vbCr)
             ServerNetworkStream.Write(data, 0, data.Length)
             ServerNetworkStream.ReadTimeout = 5000
             Dim numberOfBytesRead As Integer
