@@ -530,33 +530,33 @@ Public Class RecordsFromServer
                 OrderList = Split(System.Text.Encoding.ASCII.GetString(readBuffer, 0, numberOfBytesRead), vbCrLf)
                 If OrderList(0).Length > 0 Then
                     For Each ProcessLine In OrderList
-                        Dim FirstLine As String = Nothing
+                        Dim Decrypted As String = Nothing
                         If InStr(ProcessLine, "$") = 1 Then
                             Dim Order As String() = ProcessLine.Split(vbCr)
                             Order(0) = RemoveFirst(Order(0))
-                            FirstLine = Decrypt(Order(0), System.DateTime.Now)
-                            If FirstLine = Nothing Then
+                            Decrypted = Decrypt(Order(0), System.DateTime.Now)
+                            If Decrypted = Nothing Then
                                 MsgBox("File message returned was invalid.", MsgBoxStyle.Critical, "Decryption Failed")
                                 Console.WriteLine("Decrypt Failed")
                                 ServerThreadRun = False
-                            ElseIf FirstLine = "False" Then
+                            ElseIf Decrypted = "False" Then
                                 MsgBox("Username and/or Password is invalid.", MsgBoxStyle.Critical, "Authentication Failed")
                                 Console.WriteLine("Auth Failed")
                                 ServerThreadRun = False
                             Else
                                 Console.WriteLine("User Data:")
-                                Console.WriteLine(FirstLine)
-                                If FirstLine = "There is no file in Directory." Then
+                                Console.WriteLine(Decrypted)
+                                If Decrypted = "There is no file in Directory." Then
                                     MsgBox("There is no file in your Directory.", MsgBoxStyle.Information, "No Files")
                                     ServerThreadRun = False
-                                ElseIf FirstLine = "There was an error." Then
+                                ElseIf Decrypted = "There was an error." Then
                                     MsgBox("There was an error.", MsgBoxStyle.Information, "Error")
                                     ServerThreadRun = False
-                                ElseIf FirstLine = "False" Then
+                                ElseIf Decrypted = "False" Then
                                     MsgBox("There was an unidentified error.", MsgBoxStyle.Information, "Error")
                                     ServerThreadRun = False
                                 Else
-                                    Dim ret As String() = FirstLine.Split(vbLf)
+                                    Dim ret As String() = Decrypted.Split(vbLf)
                                     For Each RL As String In ret
                                         TempCSVFile.Add(RL)
                                     Next

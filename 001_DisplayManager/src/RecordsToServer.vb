@@ -299,8 +299,8 @@ Public Class RecordsToServer
         For Each lvi As ListViewItem In TimeList.Items
             NewListOfTimes.Add("0" & "," & lvi.SubItems(0).Text & "," & lvi.SubItems(1).Text & "," & lvi.SubItems(2).Text & "," & lvi.SubItems(3).Text & ",")
         Next
-        For Each TLTL As ListViewItem In TotalTimeList.Items
-            NewListOfTimes.Add(TLTL.SubItems(3).Text & "," & TLTL.SubItems(0).Text & "," & TLTL.SubItems(1).Text & "," & TLTL.SubItems(2).Text & "," & TLTL.SubItems(4).Text & ",")
+        For Each lvi As ListViewItem In TotalTimeList.Items
+            NewListOfTimes.Add(lvi.SubItems(3).Text & "," & lvi.SubItems(0).Text & "," & lvi.SubItems(1).Text & "," & lvi.SubItems(2).Text & "," & lvi.SubItems(4).Text & ",")
         Next
         ' The existing list is cleared and refilled, not replaced, so the slot must already hold a
         ' list.
@@ -511,9 +511,9 @@ Public Class RecordsToServer
                         For Each TextLine As String In ServerSplit
                             Dim Decrypted As String = Nothing
                             If InStr(TextLine, "$") = 1 Then
-                                Dim str = TextLine.Split(Chr(13))
-                                str(0) = RemoveFirst(str(0))
-                                Decrypted = Encryption.Decrypt(str(0), Date.Now)
+                                Dim LineParts = TextLine.Split(Chr(13))
+                                LineParts(0) = RemoveFirst(LineParts(0))
+                                Decrypted = Encryption.Decrypt(LineParts(0), Date.Now)
                                 If Decrypted = Nothing Then
                                     Console.WriteLine("Decrypt Failed")
                                     ServerThreadRun = False
@@ -592,8 +592,8 @@ Public Class RecordsToServer
             If TrackList.FocusedItem IsNot Nothing And Not TrackListLock Then
                 Dim TrackIndex As Integer = TrackList.FocusedItem.Index
 
-                For Each value2 In V_Times(TrackIndex)
-                    Dim LineArray() As String = value2.Split(",")
+                For Each TimeRow In V_Times(TrackIndex)
+                    Dim LineArray() As String = TimeRow.Split(",")
 
                     If LineArray(0) = "0" Then
                         AddItemTimeList(-1, LineArray(1), LineArray(2), LineArray(3), LineArray(4))
