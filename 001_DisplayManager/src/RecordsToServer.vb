@@ -686,7 +686,7 @@ Public Class RecordsToServer
             MsgBox(ex.Message, vbOKOnly + vbCritical, "ERROR")
         End Try
     End Sub
-    Private Sub RecordsFromServer_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+    Private Sub RecordsToServer_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         ' An unticked box overwrites the stored value, so it is not loaded into the form next
         ' time.
         If UsernameCB.Checked = False Then My.Settings.ServerRecordsUsername = Encryption.Encrypt("", "")
