@@ -481,7 +481,7 @@ Public Class RecordsToServer
         End While
         If ServerThreadRun = True Then MessageBox.Show("Server Connection has failed.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
     End Sub
-    Dim isShutdown As Object = False
+    Dim isShutdown As Boolean = False
     Dim uploadData As Boolean = False
     Dim uploadNow As Boolean = False
     Dim username As String = ""
