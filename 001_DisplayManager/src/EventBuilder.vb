@@ -47,7 +47,7 @@ Public Class EventBuilder
     ''' Cancelling every collapse keeps the run tree always expanded, matching the hidden plus/minus
     ''' buttons.
     ''' </summary>
-    Private Sub TreeView1_BeforeCollapse(sender As Object, e As TreeViewCancelEventArgs) Handles RunList.BeforeCollapse
+    Private Sub RunList_BeforeCollapse(sender As Object, e As TreeViewCancelEventArgs) Handles RunList.BeforeCollapse
         e.Cancel = True
     End Sub
 
