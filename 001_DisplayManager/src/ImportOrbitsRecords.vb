@@ -31,7 +31,7 @@ Public Class ImportOrbitsRecords
         NewRecordList.View = View.Details
         NewRecordList.GridLines = True
         NewRecordList.FullRowSelect = True
-        Dim ListView1 As ListViewItem
+        Dim TrackItem As ListViewItem
         Dim LItems As String()
         Dim TrackLength As Object
 
@@ -54,9 +54,9 @@ Public Class ImportOrbitsRecords
                 LItems = New String(4) {}
                 LItems(0) = Splitstring(0)
                 LItems(1) = TrackLength
-                ListView1 = New ListViewItem(LItems)
+                TrackItem = New ListViewItem(LItems)
                 'Finally add the item.
-                ImportExistingName.Items.Add(ListView1)
+                ImportExistingName.Items.Add(TrackItem)
             Next
         Else
             ImportExistingName.Enabled = False
@@ -80,11 +80,11 @@ Public Class ImportOrbitsRecords
                     subitems(3) = splitstring(3)
                     subitems(0) = splitstring(5)
 
-                    Dim date1 As DateTime = New DateTime(1970, 1, 1, 0, 0, 0) ' Jan 1, 1970
+                    Dim epoch As DateTime = New DateTime(1970, 1, 1, 0, 0, 0) ' Jan 1, 1970
                     ' The value is divided by 1000 before being added as milliseconds, so it is
                     ' read as microseconds since 1970: 1500000000000000 becomes 1500000000000 ms.
                     ' Non-numeric text throws here.
-                    Dim recordDate As DateTime = date1.AddMilliseconds(Long.Parse(splitstring(7)) / 1000)
+                    Dim recordDate As DateTime = epoch.AddMilliseconds(Long.Parse(splitstring(7)) / 1000)
                     subitems(1) = recordDate.Date
                     ' The short date text follows the current culture; slashes become dashes so
                     ' the stored date has one fixed separator.
