@@ -118,15 +118,15 @@ Module ProcessRecords
 
         Try
             Dim recordsplit = record.Split("-"c)
-            Dim recordsplitdays = contender.Split("-"c)
+            Dim contendersplit = contender.Split("-"c)
 
-            If Integer.Parse(recordsplitdays(2)) > Integer.Parse(recordsplit(2)) Then
+            If Integer.Parse(contendersplit(2)) > Integer.Parse(recordsplit(2)) Then
                 Return True
-            ElseIf Integer.Parse(recordsplitdays(2)) = Integer.Parse(recordsplit(2)) Then
-                If Integer.Parse(recordsplitdays(1)) > Integer.Parse(recordsplit(1)) Then
+            ElseIf Integer.Parse(contendersplit(2)) = Integer.Parse(recordsplit(2)) Then
+                If Integer.Parse(contendersplit(1)) > Integer.Parse(recordsplit(1)) Then
                     Return True
-                ElseIf Integer.Parse(recordsplitdays(1)) = Integer.Parse(recordsplit(1)) Then
-                    If Integer.Parse(recordsplitdays(0)) > Integer.Parse(recordsplit(0)) Then
+                ElseIf Integer.Parse(contendersplit(1)) = Integer.Parse(recordsplit(1)) Then
+                    If Integer.Parse(contendersplit(0)) > Integer.Parse(recordsplit(0)) Then
                         Return True
                     End If
                 End If
