@@ -205,7 +205,7 @@ Public Class TrackRecords
         Try
             ' TrackListLock stops a reload from happening while LoadTracks is clearing and
             ' refilling the list.
-            If TrackList.FocusedItem IsNot Nothing And TrackListLock = False And TrackListLock = False Then
+            If TrackList.FocusedItem IsNot Nothing And TrackListLock = False Then
                 NewFastTimeToolStripMenuItem.Enabled = True
                 NewTotalTimeToolStripMenuItem.Enabled = True
                 ClearDisplays(TimeList)
