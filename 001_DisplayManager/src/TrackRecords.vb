@@ -256,11 +256,11 @@ Public Class TrackRecords
         filelist = New List(Of String)
         Dim RecordsDir As New DirectoryInfo(FileLocation)
         For Each File In RecordsDir.GetFiles
-            Dim arrayOut As String() = File.Name.Split(".")
-            If arrayOut(2) = "txt" Then
-                AddItemTrackList(arrayOut(0), arrayOut(1) + " Km")
+            Dim NameParts As String() = File.Name.Split(".")
+            If NameParts(2) = "txt" Then
+                AddItemTrackList(NameParts(0), NameParts(1) + " Km")
             Else
-                AddItemTrackList(arrayOut(0), arrayOut(1) + "." + arrayOut(2) + " Km")
+                AddItemTrackList(NameParts(0), NameParts(1) + "." + NameParts(2) + " Km")
             End If
             filelist.Add(File.Name)
             Console.WriteLine(File.Name)
@@ -638,20 +638,20 @@ Public Class TrackRecords
                 End If
                 ' Combine all text files into One  Track.Length,Laps,Time,Date,Class,Comment
                 Dim RecordsDir As New DirectoryInfo(FileLocation)
-                Dim RecDir = RecordsDir.GetFiles
+                Dim TrackFiles = RecordsDir.GetFiles
                 Using Sw As System.IO.StreamWriter = System.IO.File.AppendText(SaveFileDialog1.FileName)
                     ' Same header as the CSV import expects. Each stored line already starts with
                     ' the lap field, so only the track name is put in front of it.
                     Sw.WriteLine("Track.Length,Laps,Time,Date,Class,Comment")
-                    For Each File In RecDir
-                        Dim arrayOut As String() = File.Name.Split(".")
+                    For Each File In TrackFiles
+                        Dim NameParts As String() = File.Name.Split(".")
                         Dim Track As String = ""
                         ' Rebuilds "Name.Length" from the file name. "Brands.4.txt" gives
                         ' "Brands.4" and "Brands.3.9.txt" gives "Brands.3.9".
-                        If arrayOut(2) = "txt" Then
-                            Track = arrayOut(0) + "." + arrayOut(1)
+                        If NameParts(2) = "txt" Then
+                            Track = NameParts(0) + "." + NameParts(1)
                         Else
-                            Track = arrayOut(0) + "." + arrayOut(1) + "." + arrayOut(2)
+                            Track = NameParts(0) + "." + NameParts(1) + "." + NameParts(2)
                         End If
                         For Each line As String In System.IO.File.ReadAllLines(File.FullName)
                             Console.WriteLine(line)
@@ -717,18 +717,18 @@ Public Class TrackRecords
         ListView1.GridLines = True
         ListView1.FullRowSelect = True
         Dim Trackitm As String() = New String(5) {}
-        Dim iMatch As String() = itemToAdd.Split(",")
-        If iMatch.Length < 5 Then Return ListView1
-        Trackitm(0) = iMatch(0)
-        Trackitm(1) = iMatch(1)
-        Trackitm(2) = iMatch(2)
-        Trackitm(3) = iMatch(3)
-        Trackitm(4) = iMatch(4)
+        Dim LineFields As String() = itemToAdd.Split(",")
+        If LineFields.Length < 5 Then Return ListView1
+        Trackitm(0) = LineFields(0)
+        Trackitm(1) = LineFields(1)
+        Trackitm(2) = LineFields(2)
+        Trackitm(3) = LineFields(3)
+        Trackitm(4) = LineFields(4)
         Dim itm = New ListViewItem(Trackitm)
-        If iMatch(0) = "0" Then        ' Fast Time
+        If LineFields(0) = "0" Then        ' Fast Time
             Dim index As Integer = -1
             For Each item As ListViewItem In ListView1.Items
-                If item.SubItems(0).Text = "0" And item.SubItems(3).Text = iMatch(3) Then
+                If item.SubItems(0).Text = "0" And item.SubItems(3).Text = LineFields(3) Then
                     index = item.Index
                     Exit For
                 End If
@@ -737,7 +737,7 @@ Public Class TrackRecords
                 ListView1.Items.Add(itm)
             Else
                 Dim time1 = ListView1.Items(index).SubItems(1).Text
-                Dim time2 = iMatch(1)
+                Dim time2 = LineFields(1)
                 ' When ReturnFaster gives back the stored time, the new line is dropped.
                 If uniFunctions.ReturnFaster(time1, time2) = time1 Then         '  Ignore line or replace existing
                     Return ListView1
@@ -806,17 +806,17 @@ Public Class TrackRecords
         Dim UploadRecordsToServer As New RecordsToServer
         ' Combine all text files into One  Track.Length,Laps,Time,Date,Class,Comment
         Dim RecordsDir As New DirectoryInfo(FileLocation)
-        Dim RecDir = RecordsDir.GetFiles
+        Dim TrackFiles = RecordsDir.GetFiles
         Dim CSVfile = New List(Of String)
         '   make a list of lines (csv) then pass it to the server
         CSVfile.Add("Track.Length,Laps,Time,Date,Class,Comment")
-        For Each File In RecDir
-            Dim arrayOut As String() = File.Name.Split(".")
+        For Each File In TrackFiles
+            Dim NameParts As String() = File.Name.Split(".")
             Dim Track As String = ""
-            If arrayOut(2) = "txt" Then
-                Track = arrayOut(0) + "." + arrayOut(1)
+            If NameParts(2) = "txt" Then
+                Track = NameParts(0) + "." + NameParts(1)
             Else
-                Track = arrayOut(0) + "." + arrayOut(1) + "." + arrayOut(2)
+                Track = NameParts(0) + "." + NameParts(1) + "." + NameParts(2)
             End If
             For Each line As String In System.IO.File.ReadAllLines(File.FullName)
                 Console.WriteLine(line)
