@@ -631,23 +631,23 @@ Public Class RecordsToServer
             For Each strLine In inList
                 ErrMessage = strLine
                 If Not strLine = "" Then
-                    Dim strTrackName() As String = Strings.Split(strLine, ",")
+                    Dim splitLine() As String = Strings.Split(strLine, ",")
                     ' Skips a row of fewer than six comma-separated fields, the header row, and any
                     ' row whose first field is "Track.Length" or blank while its second field is
                     ' "Laps" or blank.
-                    If strTrackName.Length < 6 Then Continue For
-                    If Not ((strTrackName(0) = "Track.Length" Or strTrackName(0) = "") And (strTrackName(1) = "Laps" Or strTrackName(1) = "")) Then
-                        If Not V_TrackList.Contains(strTrackName(0)) Then
-                            V_TrackList.Add(strTrackName(0))
-                            Dim i As Integer = V_TrackList.IndexOf(strTrackName(0))
+                    If splitLine.Length < 6 Then Continue For
+                    If Not ((splitLine(0) = "Track.Length" Or splitLine(0) = "") And (splitLine(1) = "Laps" Or splitLine(1) = "")) Then
+                        If Not V_TrackList.Contains(splitLine(0)) Then
+                            V_TrackList.Add(splitLine(0))
+                            Dim i As Integer = V_TrackList.IndexOf(splitLine(0))
                             If i >= V_Times.Length Then ReDim Preserve V_Times(i)
                             If V_Times(i) Is Nothing Then V_Times(i) = New List(Of String)
                         End If
-                        Dim x As Integer = V_TrackList.IndexOf(strTrackName(0))
+                        Dim x As Integer = V_TrackList.IndexOf(splitLine(0))
                         ' Example: the row "Oval.12.5,0,12.34,D,Stock,PB" adds "Oval.12.5" once to
                         ' V_TrackList and "0,12.34,D,Stock,PB" to its slot. A first field of "0"
                         ' marks a fastest lap; any other value is the lap count of a total time.
-                        V_Times(x).Add(strTrackName(1) & "," & strTrackName(2) & "," & strTrackName(3) & "," & strTrackName(4) & "," & strTrackName(5))
+                        V_Times(x).Add(splitLine(1) & "," & splitLine(2) & "," & splitLine(3) & "," & splitLine(4) & "," & splitLine(5))
 
                     End If
 
@@ -666,18 +666,18 @@ Public Class RecordsToServer
 
 
             For Each strLine In TempCSVFile
-                Dim strTime() As String = Strings.Split(strLine, ",")
+                Dim splitLine() As String = Strings.Split(strLine, ",")
 
-                If Not ((strTime(0) = "Track.Length" Or strTime(0) = "") And (strTime(1) = "Laps" Or strTime(0) = "")) Then
+                If Not ((splitLine(0) = "Track.Length" Or splitLine(0) = "") And (splitLine(1) = "Laps" Or splitLine(0) = "")) Then
 
                     Using writer As System.IO.StreamWriter =
-                System.IO.File.AppendText(Filelocation & strTime(0) & ".txt")
-                        If strTime(1) = 0 Then
+                System.IO.File.AppendText(Filelocation & splitLine(0) & ".txt")
+                        If splitLine(1) = 0 Then
 
 
-                            writer.WriteLine("0" & "," & strTime(2) & "," & strTime(3) & "," & strTime(4) & "," & strTime(5) & ",")
+                            writer.WriteLine("0" & "," & splitLine(2) & "," & splitLine(3) & "," & splitLine(4) & "," & splitLine(5) & ",")
                         Else
-                            writer.WriteLine(strTime(1) & "," & strTime(2) & "," & strTime(3) & "," & strTime(4) & "," & strTime(5) & ",")
+                            writer.WriteLine(splitLine(1) & "," & splitLine(2) & "," & splitLine(3) & "," & splitLine(4) & "," & splitLine(5) & ",")
                         End If
                     End Using
                 End If
