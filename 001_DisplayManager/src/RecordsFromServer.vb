@@ -556,8 +556,7 @@ Public Class RecordsFromServer
                                     MsgBox("There was an unidentified error.", MsgBoxStyle.Information, "Error")
                                     ServerThreadRun = False
                                 Else
-                                    Dim ret As String() = Decrypted.Split(vbLf)
-                                    For Each RL As String In ret
+                                    For Each RL As String In Decrypted.Split(vbLf)
                                         TempCSVFile.Add(RL)
                                     Next
                                     ImportList(TempCSVFile)
