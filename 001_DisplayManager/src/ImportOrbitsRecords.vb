@@ -33,7 +33,7 @@ Public Class ImportOrbitsRecords
         NewRecordList.FullRowSelect = True
         Dim TrackItem As ListViewItem
         Dim LItems As String()
-        Dim TrackLength As Object
+        Dim TrackLength As String
 
         'Perform actions if is populated. Else disable.
         If Not IsNothing(TrackList) Then
